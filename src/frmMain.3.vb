@@ -1,0 +1,10 @@
+Imports System.Data.OleDb
+Imports System.Data.SqlServerCe
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+End Class

@@ -1,0 +1,64 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtDescAdd As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd8 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd7 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd6 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd5 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubTextAdd1 As System.Windows.Forms.TextBox
+    Friend WithEvents picAddType7 As System.Windows.Forms.PictureBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents fraSetup As System.Windows.Forms.Panel
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents picUnit8 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit7 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit6 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit5 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit4 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit3 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit2 As System.Windows.Forms.PictureBox
+    Friend WithEvents picUnit1 As System.Windows.Forms.PictureBox
+    Friend WithEvents chk8 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk7 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk6 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk5 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk4 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk3 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk2 As System.Windows.Forms.CheckBox
+    Friend WithEvents chk1 As System.Windows.Forms.CheckBox
+    Friend WithEvents txtRate8 As System.Windows.Forms.TextBox
+    Friend WithEvents txtRate7 As System.Windows.Forms.TextBox
+
+End Class
