@@ -79,7 +79,7 @@ Partial Public Class frmMain
 
                     datNoticeEnd = Now()
                     dblSeconds(intButtonNo) = dblSeconds(intButtonNo) + (DateDiff("s", datNoticeStart, datNoticeEnd))
-                ElseIf (dtr("SubStart") < (DateToSerialization(CDate(lblFrom.Text))) And dtr("SubStop") < (DateToSerialization(CDate(lblFrom.Text)))) Or (dtr("SubStart") > (DateToSerialization(DateAdd(DateInterval.Day, 1, lblTo.Text))) And dtr("SubStop") > (DateToSerialization(DateAdd(DateInterval.Day, 1, lblTo.Text)))) Then
+                ElseIf (dtr("SubStart") < (DateToSerialization(CDate(lblFrom.Text))) And dtr("SubStop") < (DateToSerialization(CDate(lblFrom.Text)))) Or (dtr("SubStart") > (DateToSerialization(DateAdd(DateInterval.Day, 1, CDate(lblTo.Text)))) And dtr("SubStop") > (DateToSerialization(DateAdd(DateInterval.Day, 1, CDate(lblTo.Text))))) Then
 
                 Else
                     Dim datNoticeStart As Date
@@ -91,8 +91,8 @@ Partial Public Class frmMain
                     End If
                     ' Ends are capped at midnight at the start of the day after lblTo, so the
                     ' lblTo day itself is included.
-                    If dtr("SubStop") > (DateToSerialization(DateAdd(DateInterval.Day, 1, lblTo.Text))) Then
-                        datNoticeEnd = DateAdd(DateInterval.Day, 1, lblTo.Text)
+                    If dtr("SubStop") > (DateToSerialization(DateAdd(DateInterval.Day, 1, CDate(lblTo.Text)))) Then
+                        datNoticeEnd = DateAdd(DateInterval.Day, 1, CDate(lblTo.Text))
                     Else
                         datNoticeEnd = SerializationToDate(dtr("SubStop"))
                     End If
