@@ -356,7 +356,7 @@ Partial Public Class frmMain
                 ' Create all the tables to store the maintask data etc
                 Call ExecuteSQLCommand("CREATE TABLE owner ( O_ID int IDENTITY (100,1) Primary Key, SerialNo nvarchar(30), DateInstalled nvarchar(30), IsRegistered nvarchar(30), F4 nvarchar(30), F5 nvarchar(30), F6 nvarchar(30), F7 nvarchar(30), F8 nvarchar(30), F9 nvarchar(30), flgDisableBBAsTrialExpired nvarchar(30))")
 
-                Call ExecuteSQLCommand("CREATE TABLE SubStartStop (S_ID int IDENTITY (100,1) Primary Key, ID int, MainID int,  ButtonNo int, SubStart real, SubStop real, Type nvarchar(10))")
+                Call ExecuteSQLCommand("CREATE TABLE SubStartStop (S_ID int IDENTITY (100,1) Primary Key, ID int, MainID int,  ButtonNo int, SubStart float, SubStop float, Type nvarchar(10))")
                 Call ExecuteSQLCommand("CREATE TABLE SubTasks ( ST_ID int IDENTITY (100,1) Primary Key, ID int, DispType int, OnOrOff int, ButtonNo int, MainID int, Name nvarchar(100), Billable int, BillRate real)")
                 Call ExecuteSQLCommand("CREATE TABLE MainTasks (M_ID int IDENTITY (100,1) Primary Key, ID int, HoursInDay real, Name nvarchar(100), Description nvarchar(100))")
                 Call ExecuteSQLCommand("CREATE TABLE MiscBB (MBB_ID int IDENTITY (100,1) Primary Key, ID int, LastViewed nvarchar(100))")

@@ -184,8 +184,8 @@ Partial Public Class frmMain
             'If the button is on then increment the total. Off buttons don't take any time
             If intButton_On_Flag(i) = 1 Then
                 ' This adds the real time since the previous tick, not the timer interval, so a
-                ' late tick still counts the full time. This only works because datTimeBefore is
-                ' set to datTimeNow at the end of this routine.
+                ' late tick still counts the full time. This only works because datTimeBefore moves
+                ' on by the whole seconds counted here at the end of this routine.
                 dblSubSeconds(i) = dblSubSeconds(i) + dblSecondsDifference
             End If
 
@@ -284,7 +284,7 @@ Partial Public Class frmMain
         Display_Main()
 
         'Set the Old Date
-        datTimeBefore = datTimeNow
+        datTimeBefore = DateAndTime.DateAdd(DateInterval.Second, dblSecondsDifference, datTimeBefore)
 
 
     End Sub

@@ -1,0 +1,102 @@
+Imports System.Data.SqlServerCe
+
+Public Class TimingTests
+
+    Private Shared Function Seconds(ByVal form As frmMain) As Double()
+        Return CType(Field(form, "dblSubSeconds"), Double())
+    End Function
+
+    <Fact>
+    Public Sub TappingAButtonTimesItAndStopsTheOneBefore()
+        NewFolder()
+        Dim form As frmMain = Start()
+        Tap(form.picMain, 30, 180)      ' button 5, Clients: billable at 5.00 an hour
+        Run(3200)
+        Tap(form.picMain, 90, 180)      ' button 6, Phone: not billable
+        Run(2200)
+
+        Dim rows = Query("SELECT * FROM SubStartStop ORDER BY S_ID", "ButtonNo", "SubStart", "SubStop")
+        Assert.Equal({5, 6}, rows.Select(Function(row) CInt(row(0))))
+        Assert.InRange(CDbl(rows(0)(2)) - CDbl(rows(0)(1)), 2, 5)
+        Assert.Equal(DBNull.Value, rows(1)(2))
+        Assert.Equal({0, 0, 0, 0, 0, 1, 0, 0}, Query("SELECT * FROM SubTasks ORDER BY ButtonNo", "OnOrOff").Select(Function(row) CInt(row(0))))
+        Assert.Equal({0, 0, 0, 0, 0, 0, 1, 0, 0}, CType(Field(form, "intButton_On_Flag"), Integer()))
+
+        Assert.InRange(Seconds(form)(5), 3, 5)
+        Assert.InRange(Seconds(form)(6), 1, 3)
+        Assert.Equal(Seconds(form)(5), CDbl(Field(form, "dblBillableSeconds")))
+        Assert.Equal(Seconds(form)(6), CDbl(Field(form, "dblNonBillableSeconds")))
+        Assert.Equal(Seconds(form)(5) + Seconds(form)(6), CDbl(Field(form, "dblTotalSeconds")))
+        Assert.True(CType(Field(form, "dblButtonAmount"), Double())(5) > 0)
+        Assert.NotEqual("00:00:00:00", Field(form, "lblB05Time"))
+        form.Close()
+
+        Dim again As frmMain = Start()
+        Assert.True(Seconds(again)(5) >= 3)
+        Assert.True(Seconds(again)(6) >= 1)
+        again.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TappingAUnitStripCyclesTheUnitAndStoresIt()
+        NewFolder()
+        Dim form As frmMain = Start()
+        Tap(form.picMain, 30, 140)      ' the strip under button 1
+        Run(700)
+        Assert.Equal(2, Query("SELECT * FROM SubTasks WHERE ButtonNo = 1", "DispType").Single()(0))
+        Assert.Equal("0 Min", Field(form, "lblB01Time"))
+        For intTap As Integer = 2 To 8
+            Tap(form.picMain, 30, 140)
+        Next
+        Assert.Equal(1, Query("SELECT * FROM SubTasks WHERE ButtonNo = 1", "DispType").Single()(0))
+        Assert.Equal(1, CType(Field(form, "intButUnit"), Integer())(1))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PickingATaskStoresItAndLoadsItsButtons()
+        NewFolder()
+        Start().Close()
+        Using cn As New SqlCeConnection("data source =\my documents\BBuddyV4.sdf")
+            cn.Open()
+            Dim cmd As New SqlCeCommand("INSERT INTO MainTasks(ID, Name, Description, HoursInDay) VALUES (50, 'Beta', 'Second', 8)", cn)
+            cmd.ExecuteNonQuery()
+            For intButton As Integer = 1 To 8
+                cmd.CommandText = "INSERT INTO SubTasks(ID, OnOrOff, ButtonNo, MainID, Name, Billable, BillRate, DispType) VALUES (" & (50 + intButton) & ", 0, " & intButton & ", 50, 'Beta" & intButton & "', 0, 0, 1)"
+                cmd.ExecuteNonQuery()
+            Next
+            cmd.CommandText = "INSERT INTO SubStartStop(MainID, ButtonNo, SubStart, SubStop, Type) VALUES (50, 2, 1000, 1090, 'START')"
+            cmd.ExecuteNonQuery()
+        End Using
+
+        Dim form As frmMain = Start()
+        form.cmbTask.SelectedItem = "Beta"
+        Assert.Equal("Beta", Query("SELECT * FROM MiscBB", "LastViewed").Single()(0))
+        Assert.Equal("Beta", form.lblSelectedTask.Text)
+        Assert.Equal("Beta2", form.txt2.Text)
+        Assert.Equal(90, Seconds(form)(2))
+        Assert.Equal(0, Seconds(form)(5))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ResetTaskTimesAsksFirstThenClearsTheTimes()
+        NewFolder()
+        Dim form As frmMain = Start()
+        Tap(form.picMain, 30, 180)
+        Run(2200)
+        Tap(form.picMain, 30, 180)
+        Answer = "No"
+        form.MenuItem15.PerformClick()
+        Assert.True(Seconds(form)(5) >= 1)
+        Assert.Single(Query("SELECT * FROM SubStartStop", "S_ID"))
+
+        Answer = "Yes"
+        form.MenuItem15.PerformClick()
+        Assert.All(Seconds(form), Sub(dblSeconds) Assert.Equal(0, dblSeconds))
+        Assert.Empty(Query("SELECT * FROM SubStartStop", "S_ID"))
+        Assert.Equal(2, Messages.Count)
+        form.Close()
+    End Sub
+
+End Class
