@@ -207,8 +207,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub picCal_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picCal.MouseUp
-        If TimerYear.Interval > 0 Then
-            TimerYear.Interval = 0
+        ' The handheld's timer took an Interval of 0, which .NET refuses; 1 stands for it here.
+        If TimerYear.Interval > 1 Then
+            TimerYear.Interval = 1
             DrawNumericDaysOfMonthMatrix(stDate)
         End If
 

@@ -19,6 +19,9 @@ Public Module Harness
         Dim strFolder As String = Path.Combine(Path.GetTempPath(), "bbtest-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strFolder)
         Environment.CurrentDirectory = strFolder
+        For Each form As frmMain In Application.OpenForms.OfType(Of frmMain)().ToList()
+            form.Close()
+        Next
         Messages.Clear()
         Answer = "OK"
         If answerer Is Nothing Then answerer = New Timer With {.Interval = 50, .Enabled = True}
