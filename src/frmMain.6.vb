@@ -371,6 +371,11 @@ SkipFndId:
 
 	Private Sub MenuItem10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
 
+        ' The help that the program holds, in front of the other screens.
+        Get_Help()
+        fraHelpDisplay.Visible = True
+        fraHelpDisplay.BringToFront()
+
         Dim sFileLaunch As String
 
         ' CodeBase gives the folder the program runs from, and the help page is expected there.

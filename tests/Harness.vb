@@ -82,6 +82,11 @@ Public Module Harness
         Application.DoEvents()
     End Sub
 
+    Public Sub Click(ByVal control As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>A private field of the form, as the screens draw from it.</summary>
     Public Function Field(ByVal form As frmMain, ByVal strName As String) As Object
         Return GetType(frmMain).GetField(strName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
