@@ -104,4 +104,33 @@ Public Module Harness
         End Using
         Return rows
     End Function
+
+    ''' <summary>Writes to the database what earlier use of the program would have left there; @0, @1 … take the values.</summary>
+    Public Sub Execute(ByVal strSql As String, ByVal ParamArray values() As Object)
+        Using cn As New SqlCeConnection("data source =\my documents\BBuddyV4.sdf")
+            cn.Open()
+            Dim cmd As New SqlCeCommand(strSql, cn)
+            For intValue As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@" & intValue, values(intValue))
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>A task with sub-tasks named after it: Beta1 … Beta8, none billable.</summary>
+    Public Sub AddTask(ByVal strName As String, ByVal intId As Integer)
+        Execute("INSERT INTO MainTasks(ID, Name, Description, HoursInDay) VALUES (@0, @1, 'Second', 8)", intId, strName)
+        For intButton As Integer = 1 To 8
+            Execute("INSERT INTO SubTasks(ID, OnOrOff, ButtonNo, MainID, Name, Billable, BillRate, DispType) VALUES (@0, 0, @1, @2, @3, 0, 0, 1)", intId + intButton, intButton, intId, strName & intButton)
+        Next
+    End Sub
+
+    ''' <summary>Recorded time: a closed start/stop row, in seconds since 2000 as the program keeps them.</summary>
+    Public Sub AddTime(ByVal intMainId As Integer, ByVal intButton As Integer, ByVal datStart As Date, ByVal intSeconds As Integer)
+        Dim dblStart As Double = (datStart - #1/1/2000#).TotalSeconds
+        Execute("INSERT INTO SubStartStop(MainID, ButtonNo, SubStart, SubStop, Type) VALUES (@0, @1, @2, @3, 'START')", intMainId, intButton, dblStart, dblStart + intSeconds)
+    End Sub
+
+    ''' <summary>The example task, Acme Corp., has ID 2 in a new database.</summary>
+    Public Const ACME As Integer = 2
 End Module

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Data.SqlServerCe
 
 Public Class ReportTests
 
@@ -14,18 +13,8 @@ Public Class ReportTests
         NewFolder()
         Start().Close()
         ' Clients (5.00 an hour) has an hour today and two hours 40 days ago, outside the range.
-        Dim dblToday As Double = (Today - #1/1/2000#).TotalSeconds
-        Using cn As New SqlCeConnection("data source =\my documents\BBuddyV4.sdf")
-            cn.Open()
-            Dim cmd As New SqlCeCommand("INSERT INTO SubStartStop(MainID, ButtonNo, SubStart, SubStop, Type) VALUES (2, 5, @Start, @Stop, 'START')", cn)
-            cmd.Parameters.AddWithValue("@Start", dblToday + 60)
-            cmd.Parameters.AddWithValue("@Stop", dblToday + 3660)
-            cmd.ExecuteNonQuery()
-            cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@Start", dblToday - 40 * 86400)
-            cmd.Parameters.AddWithValue("@Stop", dblToday - 40 * 86400 + 7200)
-            cmd.ExecuteNonQuery()
-        End Using
+        AddTime(ACME, 5, Today.AddMinutes(1), 3600)
+        AddTime(ACME, 5, Today.AddDays(-40), 7200)
         Dim form As frmMain = Start()
         Tap(form.picToolbar, 100, 10)       ' Reports
         Assert.True(form.fraReport.Visible)

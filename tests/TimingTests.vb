@@ -1,5 +1,3 @@
-Imports System.Data.SqlServerCe
-
 Public Class TimingTests
 
     Private Shared Function Seconds(ByVal form As frmMain) As Double()
@@ -57,17 +55,8 @@ Public Class TimingTests
     Public Sub PickingATaskStoresItAndLoadsItsButtons()
         NewFolder()
         Start().Close()
-        Using cn As New SqlCeConnection("data source =\my documents\BBuddyV4.sdf")
-            cn.Open()
-            Dim cmd As New SqlCeCommand("INSERT INTO MainTasks(ID, Name, Description, HoursInDay) VALUES (50, 'Beta', 'Second', 8)", cn)
-            cmd.ExecuteNonQuery()
-            For intButton As Integer = 1 To 8
-                cmd.CommandText = "INSERT INTO SubTasks(ID, OnOrOff, ButtonNo, MainID, Name, Billable, BillRate, DispType) VALUES (" & (50 + intButton) & ", 0, " & intButton & ", 50, 'Beta" & intButton & "', 0, 0, 1)"
-                cmd.ExecuteNonQuery()
-            Next
-            cmd.CommandText = "INSERT INTO SubStartStop(MainID, ButtonNo, SubStart, SubStop, Type) VALUES (50, 2, 1000, 1090, 'START')"
-            cmd.ExecuteNonQuery()
-        End Using
+        AddTask("Beta", 50)
+        AddTime(50, 2, Now.AddHours(-2), 90)
 
         Dim form As frmMain = Start()
         form.cmbTask.SelectedItem = "Beta"
