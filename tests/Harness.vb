@@ -51,7 +51,7 @@ Public Module Harness
                                      Catch ex As Exception
                                          failure = ex
                                      End Try
-                                     form.Close()
+                                     If Not form.IsDisposed Then form.Close()
                                  End Sub
         starter.Start()
         frmMain.Main()
@@ -79,12 +79,10 @@ Public Module Harness
         For Each strEvent As String In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(strEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {args})
         Next
-        Application.DoEvents()
     End Sub
 
     Public Sub Click(ByVal control As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
-        Application.DoEvents()
     End Sub
 
     ''' <summary>A private field of the form, as the screens draw from it.</summary>
