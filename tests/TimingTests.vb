@@ -52,6 +52,23 @@ Public Class TimingTests
     End Sub
 
     <Fact>
+    Public Sub EachUnitShowsAndChargesEveryStartedUnit()
+        NewFolder()
+        Start().Close()
+        AddTime(ACME, 5, Now.AddHours(-1), 61)  ' Clients, 5.00 an hour, 8 hours a day
+        Dim form As frmMain = Start()
+        Dim expected = {({"00:00:01:01", 61 / 3600 * 5}), ({"2 Min", 2 * 5 / 60}), ({"1 x 1/4 hr", 1.25}), ({"1 x 1/2 hr", 2.5}),
+                        ({"1 x hr", 5.0}), ({"1 x 1/4 D", 10.0}), ({"1 x 1/2 D", 20.0}), ({"1 Days", 40.0})}
+        For Each unit In expected
+            Run(600)
+            Assert.Equal(unit(0), Field(form, "lblB05Time"))
+            Assert.Equal(CDbl(unit(1)), CType(Field(form, "dblButtonAmount"), Double())(5), 6)
+            Tap(form.picMain, 30, 210)          ' the strip under button 5: next unit
+        Next
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub PickingATaskStoresItAndLoadsItsButtons()
         NewFolder()
         Start().Close()
