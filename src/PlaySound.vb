@@ -14,6 +14,12 @@ Public Class PlaySound
     Private Const SND_MEMORY As Integer = &H4
 #End Region
 
+    ''' <summary>
+    ''' The wave image now playing. SND_ASYNC reads it after PlaySoundW returns, so it stays pinned
+    ''' here until the next sound has started.
+    ''' </summary>
+    Private Shared hndSound As GCHandle
+
 #Region "List of API functions"
     <DllImport("coredll.dll")> _
     Private Shared Function PlaySoundW(ByVal szSound As Byte(), ByVal hMod As IntPtr, ByVal playSoundFlags As Integer) As Integer
@@ -37,7 +43,10 @@ Public Class PlaySound
         Dim str As Stream = myAssembly.GetManifestResourceStream("BillableBuddy.MenuPop.wav")
         Dim sound(CInt(str.Length)) As Byte
         str.Read(sound, 0, CInt(str.Length))
+        Dim hndPlaying As GCHandle = hndSound
+        hndSound = GCHandle.Alloc(sound, GCHandleType.Pinned)
         PlaySoundW(sound, IntPtr.Zero, SND_ASYNC Or SND_MEMORY)
+        If hndPlaying.IsAllocated Then hndPlaying.Free()
 
     End Sub
 
@@ -48,7 +57,10 @@ Public Class PlaySound
         Dim str As Stream = myAssembly.GetManifestResourceStream("BillableBuddy.hwandsw.wav")
         Dim sound(CInt(str.Length)) As Byte
         str.Read(sound, 0, CInt(str.Length))
+        Dim hndPlaying As GCHandle = hndSound
+        hndSound = GCHandle.Alloc(sound, GCHandleType.Pinned)
         PlaySoundW(sound, IntPtr.Zero, SND_ASYNC Or SND_MEMORY)
+        If hndPlaying.IsAllocated Then hndPlaying.Free()
 
     End Sub
 

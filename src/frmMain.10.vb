@@ -8,7 +8,8 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Rebuilds the per-button seconds for the current week (datMonday to datNextMonday) from the
     ''' SubStartStop rows of intLastViewedMainID, then the billable totals. Running entries are
-    ''' counted up to Now, so repeated calls give growing results.
+    ''' counted up to Now or next Monday, whichever comes first, so repeated calls for the current
+    ''' week give growing results.
     ''' </summary>
     Private Sub GetValuesForGraph()
         Dim dblTempResult As Double
@@ -35,6 +36,8 @@ Partial Public Class frmMain
         Catch caughtExc As Exception
             MsgBox("The following Error occured: " & caughtExc.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         ' With no rows at all the method leaves early, so dblResult and dblTotalForSpan keep
         ' whatever they held before this call.
         If flgRecordFound = False Then
@@ -51,25 +54,30 @@ Partial Public Class frmMain
             Do While dtr.Read
                 intNoOfButton = CInt(dtr("ButtonNo"))
                 ' A non-numeric SubStop marks an entry that is still running. It is timed up to
-                ' Now.
+                ' Now, but no further than next Monday.
                 If Not IsNumeric(dtr("SubStop")) Then
                     ' SubStart and SubStop are compared as serialized numbers, so both bounds must
                     ' go through DateToSerialization before comparing.
                     If dtr("SubStart") < DateToSerialization(datMonday) Then
-                        ' Starts before this Monday are clamped to one second before Monday. For
-                        ' example, an entry running since Sunday counts 601 seconds at Monday
-                        ' 00:10:00.
-                        dblStartOfDay = DateAdd("s", -1, datMonday)
+                        ' Starts before this Monday are clamped to Monday. For example, an entry
+                        ' running since Sunday counts 600 seconds at Monday 00:10:00.
+                        dblStartOfDay = datMonday
                     Else
                         dblStartOfDay = SerializationToDate(CDbl(dtr("SubStart")))
                     End If
                     dblEndOfDay = Now
-                    dblSeconds(intNoOfButton) = dblSeconds(intNoOfButton) + DateDiff("s", dblStartOfDay, dblEndOfDay)
+                    If dblEndOfDay > datNextMonday Then
+                        dblEndOfDay = datNextMonday
+                    End If
+                    ' An entry that started after this week adds nothing to it.
+                    If dblStartOfDay < dblEndOfDay Then
+                        dblSeconds(intNoOfButton) = dblSeconds(intNoOfButton) + DateDiff("s", dblStartOfDay, dblEndOfDay)
+                    End If
                 ElseIf dtr("SubStart") < DateToSerialization(datMonday) And dtr("SubStop") < DateToSerialization(datMonday) Or _
                 dtr("SubStart") > DateToSerialization(datNextMonday) And dtr("SubStop") > DateToSerialization(datNextMonday) Then
                 Else
                     If dtr("SubStart") < DateToSerialization(datMonday) Then
-                        dblStartOfDay = DateAdd("s", -1, datMonday)
+                        dblStartOfDay = datMonday
                     Else
                         dblStartOfDay = SerializationToDate(CDbl(dtr("SubStart")))
                     End If

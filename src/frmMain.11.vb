@@ -79,8 +79,9 @@ Partial Public Class frmMain
 			decimal_point = False
 			txtPayment.Text = ""
 		End If
-		' A lone "." cannot be converted by CDbl, so negation is skipped until a digit follows.
-		If txtPayment.Text = "." Then
+		' A lone "." or "," cannot be converted by CDbl, so negation is skipped until a digit
+		' follows.
+		If txtPayment.Text = "." Or txtPayment.Text = "," Then
 			Exit Sub
 		End If
 		If RTrim(txtPayment.Text) <> "" Then
@@ -178,9 +179,9 @@ Partial Public Class frmMain
 		' The OK key takes only the entry in txtPayment; a pending operator is not applied here.
 		If e.X > 68 And e.X < 86 And e.Y > 110 And e.Y < 128 Then
 			PlaySound.ClickItem()
-			' An empty entry becomes "0" so the CDbl and FormatNumber calls below have a number to
-			' parse.
-			If RTrim(txtPayment.Text) = "" Then
+			' An empty entry or a lone separator becomes "0" so the CDbl and FormatNumber calls
+			' below have a number to parse.
+			If RTrim(txtPayment.Text) = "" Or txtPayment.Text = "." Or txtPayment.Text = "," Then
 				txtPayment.Text = "0"
 			End If
 			Select Case strCalling_Type
@@ -330,6 +331,7 @@ Partial Public Class frmMain
 
 	Private Sub picDisp_txtRate1_CLS()
 		' A fresh 48 by 19 bitmap is built on every redraw.
+		If objDisplay_picDISP_txtRate1 IsNot Nothing Then objDisplay_picDISP_txtRate1.Dispose()
 		objDisplayBitmap_picDISP_txtRate1 = New Bitmap(48, 19)
 		objDisplay_picDISP_txtRate1 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate1)
 		objDisplay_picDISP_txtRate1.Clear(Color.White)
@@ -345,6 +347,7 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub picDisp_txtRate2_CLS()
+		If objDisplay_picDISP_txtRate2 IsNot Nothing Then objDisplay_picDISP_txtRate2.Dispose()
 		objDisplayBitmap_picDISP_txtRate2 = New Bitmap(48, 19)
 		objDisplay_picDISP_txtRate2 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate2)
 		objDisplay_picDISP_txtRate2.Clear(Color.White)
@@ -376,6 +379,7 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub picDisp_txtRate3_CLS()
+		If objDisplay_picDISP_txtRate3 IsNot Nothing Then objDisplay_picDISP_txtRate3.Dispose()
 		objDisplayBitmap_picDISP_txtRate3 = New Bitmap(48, 19)
 		objDisplay_picDISP_txtRate3 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate3)
 		objDisplay_picDISP_txtRate3.Clear(Color.White)
@@ -407,6 +411,7 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub picDisp_txtRate4_CLS()
+		If objDisplay_picDISP_txtRate4 IsNot Nothing Then objDisplay_picDISP_txtRate4.Dispose()
 		objDisplayBitmap_picDISP_txtRate4 = New Bitmap(48, 19)
 		objDisplay_picDISP_txtRate4 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate4)
 		objDisplay_picDISP_txtRate4.Clear(Color.White)

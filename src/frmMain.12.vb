@@ -9,6 +9,7 @@ Partial Public Class frmMain
     ''' The bitmap is 48 by 19 pixels.
     ''' </summary>
     Private Sub picDisp_txtRate5_CLS()
+        If objDisplay_picDISP_txtRate5 IsNot Nothing Then objDisplay_picDISP_txtRate5.Dispose()
         objDisplayBitmap_picDISP_txtRate5 = New Bitmap(48, 19)
         objDisplay_picDISP_txtRate5 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate5)
         objDisplay_picDISP_txtRate5.Clear(Color.White)
@@ -55,6 +56,7 @@ Partial Public Class frmMain
     ''' Same drawing rules as picDisp_txtRate5_CLS, for rate 6.
     ''' </summary>
     Private Sub picDisp_txtRate6_CLS()
+        If objDisplay_picDISP_txtRate6 IsNot Nothing Then objDisplay_picDISP_txtRate6.Dispose()
         objDisplayBitmap_picDISP_txtRate6 = New Bitmap(48, 19)
         objDisplay_picDISP_txtRate6 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate6)
         objDisplay_picDISP_txtRate6.Clear(Color.White)
@@ -88,6 +90,7 @@ Partial Public Class frmMain
     ''' Same drawing rules as picDisp_txtRate5_CLS, for rate 7.
     ''' </summary>
     Private Sub picDisp_txtRate7_CLS()
+        If objDisplay_picDISP_txtRate7 IsNot Nothing Then objDisplay_picDISP_txtRate7.Dispose()
         objDisplayBitmap_picDISP_txtRate7 = New Bitmap(48, 19)
         objDisplay_picDISP_txtRate7 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate7)
         objDisplay_picDISP_txtRate7.Clear(Color.White)
@@ -121,6 +124,7 @@ Partial Public Class frmMain
     ''' Same drawing rules as picDisp_txtRate5_CLS, for rate 8.
     ''' </summary>
     Private Sub picDisp_txtRate8_CLS()
+        If objDisplay_picDISP_txtRate8 IsNot Nothing Then objDisplay_picDISP_txtRate8.Dispose()
         objDisplayBitmap_picDISP_txtRate8 = New Bitmap(48, 19)
         objDisplay_picDISP_txtRate8 = Graphics.FromImage(objDisplayBitmap_picDISP_txtRate8)
         objDisplay_picDISP_txtRate8.Clear(Color.White)
@@ -155,6 +159,7 @@ Partial Public Class frmMain
     ''' up.
     ''' </summary>
     Private Sub picDisp_txtAddRate1_CLS()
+        If objDisplay_picDISP_txtAddRate1 IsNot Nothing Then objDisplay_picDISP_txtAddRate1.Dispose()
         objDisplayBitmap_picDISP_txtAddRate1 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate1 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate1)
         objDisplay_picDISP_txtAddRate1.Clear(Color.White)
@@ -190,6 +195,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate1_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate2_CLS()
+        If objDisplay_picDISP_txtAddRate2 IsNot Nothing Then objDisplay_picDISP_txtAddRate2.Dispose()
         objDisplayBitmap_picDISP_txtAddRate2 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate2 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate2)
         objDisplay_picDISP_txtAddRate2.Clear(Color.White)
@@ -220,6 +226,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate2_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate3_CLS()
+        If objDisplay_picDISP_txtAddRate3 IsNot Nothing Then objDisplay_picDISP_txtAddRate3.Dispose()
         objDisplayBitmap_picDISP_txtAddRate3 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate3 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate3)
         objDisplay_picDISP_txtAddRate3.Clear(Color.White)
@@ -250,6 +257,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate3_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate4_CLS()
+        If objDisplay_picDISP_txtAddRate4 IsNot Nothing Then objDisplay_picDISP_txtAddRate4.Dispose()
         objDisplayBitmap_picDISP_txtAddRate4 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate4 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate4)
         objDisplay_picDISP_txtAddRate4.Clear(Color.White)
@@ -280,6 +288,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate4_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate5_CLS()
+        If objDisplay_picDISP_txtAddRate5 IsNot Nothing Then objDisplay_picDISP_txtAddRate5.Dispose()
         objDisplayBitmap_picDISP_txtAddRate5 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate5 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate5)
         objDisplay_picDISP_txtAddRate5.Clear(Color.White)
@@ -311,6 +320,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate5_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate6_CLS()
+        If objDisplay_picDISP_txtAddRate6 IsNot Nothing Then objDisplay_picDISP_txtAddRate6.Dispose()
         objDisplayBitmap_picDISP_txtAddRate6 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate6 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate6)
         objDisplay_picDISP_txtAddRate6.Clear(Color.White)
@@ -342,6 +352,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate6_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate7_CLS()
+        If objDisplay_picDISP_txtAddRate7 IsNot Nothing Then objDisplay_picDISP_txtAddRate7.Dispose()
         objDisplayBitmap_picDISP_txtAddRate7 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate7 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate7)
         objDisplay_picDISP_txtAddRate7.Clear(Color.White)
@@ -373,6 +384,7 @@ Partial Public Class frmMain
         picDisp_txtAddRate7_DISPLAY()
     End Sub
     Private Sub picDisp_txtAddRate8_CLS()
+        If objDisplay_picDISP_txtAddRate8 IsNot Nothing Then objDisplay_picDISP_txtAddRate8.Dispose()
         objDisplayBitmap_picDISP_txtAddRate8 = New Bitmap(48, 19)
         objDisplay_picDISP_txtAddRate8 = Graphics.FromImage(objDisplayBitmap_picDISP_txtAddRate8)
         objDisplay_picDISP_txtAddRate8.Clear(Color.White)
@@ -456,11 +468,14 @@ Partial Public Class frmMain
         picProgressBar.Refresh()
     End Sub
     ''' <summary>
-    ''' Hides the bar and drops the form's reference to its bitmap. The next InitPB builds a fresh
-    ''' bitmap.
+    ''' Hides the bar and releases its bitmap and the Graphics drawing on it. The next InitPB
+    ''' builds fresh ones.
     ''' </summary>
     Private Sub CloPB()
         fraProgressBar.Visible = False
+        picProgressBar.Image = Nothing
+        If objProgressBar IsNot Nothing Then objProgressBar.Dispose()
+        If objProgressBarBitmap IsNot Nothing Then objProgressBarBitmap.Dispose()
         objProgressBarBitmap = Nothing
         GC.Collect()
     End Sub
@@ -473,8 +488,10 @@ Partial Public Class frmMain
         ' STREAM_GENERAL is shared and overwritten by each resource load, so each Bitmap must be
         ' built before the next load.
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.Button_Close2.gif")
+        If picHelpClose.Image IsNot Nothing Then picHelpClose.Image.Dispose()
         picHelpClose.Image = New Drawing.Bitmap(STREAM_GENERAL)
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.HelpTitle.gif")
+        If picHelpTitle.Image IsNot Nothing Then picHelpTitle.Image.Dispose()
         picHelpTitle.Image = New Drawing.Bitmap(STREAM_GENERAL)
         lstHelp.Items.Add("Billable Buddy Help")
         lstHelp.Items.Add("")

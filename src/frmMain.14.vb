@@ -9,8 +9,7 @@ Partial Public Class frmMain
     ''' Totals the current month's logged seconds per button for the job in intLastViewedMainID,
     ''' then draws each billable button's cost, the total cost and the billable time on the overview
     ''' panel and stores the same lines in strOverViewOutputLines. If the job has no rows or the
-    ''' first query fails, it returns before drawing anything, so the panel and stored lines keep
-    ''' their previous contents.
+    ''' first query fails, the scan is skipped and the zero totals are drawn and stored.
     ''' </summary>
     Private Sub GetValuesForPeriod3()
         Dim dblTotal As Double
@@ -42,12 +41,14 @@ Partial Public Class frmMain
         Catch Excp As Exception
             MsgBox("The following Error occured: " & Excp.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         If FoundOne = False Then
             For i = 1 To 8
                 dblSeconds(i) = 0
             Next
-            Exit Sub
+            GoTo TotalTheMonth
         End If
 
 
@@ -66,18 +67,24 @@ Partial Public Class frmMain
                 ' totals gathered so far.
                 j = dtr("ButtonNo")
 
-                ' A row whose SubStop is not numeric is counted from its start up to Now, with no
-                ' cap at the start of next month.
+                ' A row whose SubStop is not numeric is counted from its start up to Now, capped
+                ' at the start of next month.
                 If Not IsNumeric(dtr("SubStop")) Then
                     ' The dates are compared in their serialized form, which assumes that this
                     ' form sorts in the same order as the dates.
                     If dtr("SubStart") < DateToSerialization(datStartThisMonth) Then
-                        Start = DateAdd("s", -1, datStartThisMonth)
+                        Start = datStartThisMonth
                     Else
                         Start = SerializationToDate(dtr("SubStart"))
                     End If
                     datEndOfMonth = Now
-                    dblSeconds(j) = dblSeconds(j) + DateDiff("s", Start, datEndOfMonth)
+                    If datEndOfMonth > datStartNextMonth Then
+                        datEndOfMonth = datStartNextMonth
+                    End If
+                    ' A row that started after this month adds nothing to it.
+                    If Start < datEndOfMonth Then
+                        dblSeconds(j) = dblSeconds(j) + DateDiff("s", Start, datEndOfMonth)
+                    End If
                 ElseIf dtr("SubStart") < DateToSerialization(datStartThisMonth) _
                     And dtr("SubStop") < DateToSerialization(datStartThisMonth) _
                     Or dtr("SubStart") > DateToSerialization(datStartNextMonth) _
@@ -86,10 +93,9 @@ Partial Public Class frmMain
                 Else
                     'We must then take to account that the start stop part of this element may be outside month
                     If dtr("SubStart") < DateToSerialization(datStartThisMonth) Then
-                        ' A row that starts before the month is counted from one second before the
-                        ' month start. For example, a row that stops at 00:00:10 on the 1st adds
-                        ' 11 seconds.
-                        Start = DateAdd("s", -1, datStartThisMonth)
+                        ' A row that starts before the month is counted from the month start. For
+                        ' example, a row that stops at 00:00:10 on the 1st adds 10 seconds.
+                        Start = datStartThisMonth
                     Else
                         Start = SerializationToDate(dtr("SubStart"))
                     End If
@@ -111,8 +117,10 @@ Partial Public Class frmMain
         Catch Excp As Exception
             MsgBox("The following Error occured: " & Excp.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
-
+TotalTheMonth:
         ' Only billable buttons count toward the time total; other buttons are still scanned but
         ' their seconds are ignored here.
         For i = 1 To 8

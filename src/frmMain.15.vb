@@ -45,16 +45,18 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
-        ' With no rows the method returns before anything is drawn. strOverViewOutputLines then
-        ' keeps whatever it held before.
+        ' With no rows the scan is skipped, and the zero totals are drawn and written into
+        ' strOverViewOutputLines.
         If Not blnHasWindows Then
             'No windows so skip procedure
             For i = 1 To 8
 
                 dblSeconds(i) = 0
             Next i
-            Exit Sub
+            GoTo TotalTheDay
         End If
 
         ' A second reader is opened because the check above has already consumed the first row.
@@ -72,21 +74,27 @@ Partial Public Class frmMain
                 ' added.
                 Dim intIndex As Integer = dtr("ButtonNo")
                 ' A non-numeric SubStop marks a period that is still running. It is counted up to
-                ' Now, so the total grows on every call.
+                ' Now, or to the end of the day shown, so today's total grows on every call.
                 If Not IsNumeric(dtr("SubStop")) Then
                     'Knoppie sit vas
                     Dim newdtmstart As Date
                     Dim newdtmend As Date
                     If dtr("SubStart") < DateToSerialization(CStr(datStartToday)) Then
-                        ' A period that began before today is counted from one second before
-                        ' datStartToday, not from its real start.
-                        newdtmstart = DateAdd("s", -1, datStartToday)
+                        ' A period that began before today is counted from datStartToday, not
+                        ' from its real start.
+                        newdtmstart = datStartToday
                     Else
                         newdtmstart = SerializationToDate(dtr("SubStart"))
                     End If
 
                     newdtmend = Now
-                    dblSeconds(intIndex) = dblSeconds(intIndex) + DateDiff("s", newdtmstart, newdtmend)
+                    If newdtmend > datStartTomorrow Then
+                        newdtmend = datStartTomorrow
+                    End If
+                    ' A period that started after the day shown adds nothing to it.
+                    If newdtmstart < newdtmend Then
+                        dblSeconds(intIndex) = dblSeconds(intIndex) + DateDiff("s", newdtmstart, newdtmend)
+                    End If
                 Else
 
                     ' Rows lying wholly before datStartToday, or wholly after datStartTomorrow,
@@ -102,7 +110,7 @@ Partial Public Class frmMain
                         Dim newdtmstart As Date
                         Dim newdtmend As Date
                         If dtr("SubStart") < DateToSerialization(CStr(datStartToday)) Then
-                            newdtmstart = DateAdd("s", -1, datStartToday)
+                            newdtmstart = datStartToday
                         Else
                             newdtmstart = SerializationToDate(dtr("SubStart"))
                         End If
@@ -123,7 +131,10 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
+TotalTheDay:
         'Calculate Total Billable Time
         Dim dblAllTotals As Double
         ' dblAllTotals starts at 0 on every call because it is a local variable.
@@ -304,6 +315,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         ' Only this empty path re-enables Timer1, and it returns before RedrawGrid2.
         If Not blnHasWindows Then

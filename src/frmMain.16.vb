@@ -16,6 +16,7 @@ Partial Public Class frmMain
         objDisplay_Over2Object.FillRectangle(WhiteBrush, 237, 32, 4, 111)
         ' This line must follow the fill at x 237, or the fill would cover it.
         objDisplay_Over2Object.DrawLine(BlackPen, 237, 32, 237, 143)
+        LightBrush.Dispose()
 
     End Sub
     Private Sub RedrawGrid3()
@@ -27,6 +28,7 @@ Partial Public Class frmMain
         objDisplay_Over3Object.DrawLine(LightBrush, 236, 32, 236, 143)
         objDisplay_Over3Object.FillRectangle(WhiteBrush, 237, 32, 4, 111)
         objDisplay_Over3Object.DrawLine(BlackPen, 237, 32, 237, 143)
+        LightBrush.Dispose()
 
     End Sub
     Private Sub RedrawGrid()
@@ -42,6 +44,7 @@ Partial Public Class frmMain
         objDisplay_Over1Object.DrawLine(LightBrush, 236, 32, 236, 143)
         objDisplay_Over1Object.FillRectangle(WhiteBrush, 237, 32, 4, 111)
         objDisplay_Over1Object.DrawLine(BlackPen, 237, 32, 237, 143)
+        LightBrush.Dispose()
 
     End Sub
     Private Sub DrawOverviewBoxes3()
@@ -70,6 +73,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         If blSomething = False Then
             Timer1.Enabled = True
             Exit Sub
@@ -121,6 +126,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         ' The grid is painted after the bars, so its white strip from x 231 to 240 covers any bar
         ' reaching past x 230. That happens to a segment ending after about 743 hours (223 px)
@@ -255,9 +262,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub picChart_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picChart.MouseDown
-        ' The three zones are inclusive and tested with separate Ifs. x = 215 matches both the
-        ' second and the third zone, so both run and fraChart2 ends up in front. The same code is
-        ' repeated in all four MouseDown handlers, so edits must be made in each.
+        ' The three zones are inclusive and tested with separate Ifs: x 168 to 190, 191 to 215
+        ' and 216 to 240, so a tap runs one of them. The same code is repeated in all four
+        ' MouseDown handlers, so edits must be made in each.
         If e.X >= 168 And e.X <= 190 And e.Y >= 214 And e.Y <= 232 Then
 
             PlaySound.MenuPop()
@@ -277,7 +284,7 @@ Partial Public Class frmMain
             Draw_Pie_Chart()
             CloPB()
         End If
-        If e.X >= 215 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
+        If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
             H_A_F()
             fraChart2.Visible = True
@@ -309,7 +316,7 @@ Partial Public Class frmMain
             Draw_Pie_Chart()
             CloPB()
         End If
-        If e.X >= 215 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
+        If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
             H_A_F()
             fraChart2.Visible = True
@@ -341,7 +348,7 @@ Partial Public Class frmMain
             Draw_Pie_Chart()
             CloPB()
         End If
-        If e.X >= 215 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
+        If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
             H_A_F()
             fraChart2.Visible = True
@@ -374,7 +381,7 @@ Partial Public Class frmMain
             Draw_Pie_Chart()
             CloPB()
         End If
-        If e.X >= 215 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
+        If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
             H_A_F()
             fraChart2.Visible = True
@@ -395,6 +402,7 @@ Partial Public Class frmMain
 
         ' Redrawing the stored bitmap at 0, 0 erases any earlier highlight. All seven toolbars
         ' share one bitmap, so a highlight drawn once shows on every toolbar.
+        If objDisplay_ToolbarObject IsNot Nothing Then objDisplay_ToolbarObject.Dispose()
         objDisplay_ToolbarObject = Graphics.FromImage(objDisplayBitmap_ToolbarObject)
         objDisplay_ToolbarObject.DrawImage(PERSISTENT_BITMAP_Toolbar, 0, 0)
         picToolbar.Image = objDisplayBitmap_ToolbarObject
@@ -579,7 +587,8 @@ Partial Public Class frmMain
     Private Sub Calendar_CLS()
         ' The resource name must match the embedded file exactly. If it does not, the stream is
         ' Nothing and the Bitmap constructor fails. Each call starts from a fresh copy of the
-        ' image.
+        ' image, and the Graphics on the last copy is released.
+        If objDisplay_Calendar IsNot Nothing Then objDisplay_Calendar.Dispose()
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.mscroll2.gif")
         objDisplayBitmap_Calendar = New Bitmap(STREAM_GENERAL)
 

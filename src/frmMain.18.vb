@@ -125,6 +125,7 @@ Partial Public Class frmMain
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.RegisterScreen2.gif") ' READ FROM STREAM INTO PICTURE
         Dim objBitmap As Bitmap = New Bitmap(STREAM_GENERAL) ' CONVERT PICTURE STREAM TO BITMAP FOR CLASS ACCESS.
         Dim objGraphics As Graphics = Graphics.FromImage(objBitmap)
+        objGraphics.Dispose()
 
         Me.picRegisterScreen.Image = objBitmap
     End Sub

@@ -32,6 +32,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         SQL1 = "SELECT * FROM MainTasks WHERE Name = @Name"
         'execute command and insert into custom fields
@@ -60,6 +62,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         ''''''''''now get the subtasks'''''''
         SQL1 = "SELECT * FROM SubTasks WHERE MainID = " & intLastViewedMainID & " ORDER BY ButtonNo"
@@ -240,6 +244,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         'DRAW THE BUTTONS
         Draw_The_Buttons()

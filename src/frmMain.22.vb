@@ -23,10 +23,11 @@ Partial Public Class frmMain
             txtSubTextAdd6.Text = Strip_Offending(txtSubTextAdd6.Text)
             txtSubTextAdd7.Text = Strip_Offending(txtSubTextAdd7.Text)
             txtSubTextAdd8.Text = Strip_Offending(txtSubTextAdd8.Text)
-            ' This check runs before the name checks, so a value under 1 is replaced with "8.00"
-            ' even when the task is then rejected. FormatNumber gives two decimals, a leading
-            ' zero, no parentheses and no grouping. For example, 0.5 becomes "8.00".
-            If CDbl(txtHoursInDayAdd.Text) < 1 Then
+            ' This check runs before the name checks, so a value under 1, or one that is not a
+            ' number, is replaced with "8.00" even when the task is then rejected. FormatNumber
+            ' gives two decimals, a leading zero, no parentheses and no grouping. For example, 0.5
+            ' becomes "8.00".
+            If Not IsNumeric(txtHoursInDayAdd.Text) OrElse CDbl(txtHoursInDayAdd.Text) < 1 Then
                 MsgBox("The number of hours in the day cannot be less than one. This has been changed to 8.", MsgBoxStyle.Exclamation, "Add new task.")
                 txtHoursInDayAdd.Text = FormatNumber(8, 2, TriState.True, TriState.False, TriState.False)
             End If
@@ -48,6 +49,15 @@ Partial Public Class frmMain
                     Exit Sub
                 End If
             Next intItem
+            ' Every rate is checked before anything is stored, so a task is never left with only
+            ' some of its subtasks.
+            For Each txtRate As TextBox In New TextBox() {txtAddRate1, txtAddRate2, txtAddRate3, txtAddRate4, txtAddRate5, txtAddRate6, txtAddRate7, txtAddRate8}
+                If Not IsNumeric(txtRate.Text) Then
+                    MsgBox("Each rate must be a number.", MsgBoxStyle.Exclamation, "Add new task.")
+                    CloPB()
+                    Exit Sub
+                End If
+            Next
             IPB(1)
             ' There is no WHERE clause, so every MiscBB row gets the new name. This runs before
             ' the inserts, and GetLastViewedTask runs at the end.

@@ -87,9 +87,9 @@ Partial Public Class frmMain
 		' overwrites any amount left there by GET_dblRESULT.
 		dblResult = dblSeconds
 
-		' A non-numeric day length falls back to 8 hours; it only affects the day-based cases 6 to
-		' 8.
-		If IsNumeric(txtHoursInDay.Text) Then
+		' A day length that is not a number or under one hour falls back to 8 hours, as OK stores it;
+		' it only affects the day-based cases 6 to 8.
+		If IsNumeric(txtHoursInDay.Text) AndAlso CDbl(txtHoursInDay.Text) >= 1 Then
 			dblHoursInDay = CDbl(txtHoursInDay.Text)
 		Else
 			dblHoursInDay = 8
@@ -106,29 +106,29 @@ Partial Public Class frmMain
 			Case 2 'display secconds as rounded up to 1 min
 				If dblResult > 0 Then
 					' Any part of a started minute counts as a whole one, e.g. 61 seconds gives
-					' Fix(1.02) + 1 = 2 Min and 1 second gives 1 Min; zero or less shows 0.
-					intM = 1 + Fix(dblResult / 60)
+					' Ceiling(1.02) = 2 Min, 60 seconds 1 Min and 1 second 1 Min; zero or less shows 0.
+					intM = Math.Ceiling(dblResult / 60)
 				Else
 					intM = 0
 				End If
 				lblTB1 = CStr(intM) & " Min"
 			Case 3 'display seconds as rounded up to 15 mins
 				If dblResult > 0 Then
-					intM = 1 + Fix(((dblResult / 60) / 15))
+					intM = Math.Ceiling(((dblResult / 60) / 15))
 				Else
 					intM = 0
 				End If
 				lblTB1 = CStr(intM) & " x 1/4 hr"
 			Case 4 'display seconds as rounded up to 30 mins
 				If dblResult > 0 Then
-					intM = 1 + Fix(((dblResult / 60) / 30))
+					intM = Math.Ceiling(((dblResult / 60) / 30))
 				Else
 					intM = 0
 				End If
 				lblTB1 = CStr(intM) & " x 1/2 hr"
 			Case 5 'display seconds as rounded up to 60 mins
 				If dblResult > 0 Then
-					intM = 1 + Fix(((dblResult / 60) / 60))
+					intM = Math.Ceiling(((dblResult / 60) / 60))
 				Else
 					intM = 0
 				End If
@@ -136,9 +136,9 @@ Partial Public Class frmMain
 
 			Case 6 'display as days * 1/4 days, where a day = hours in day (default 8)
 				If dblResult > 0 Then
-					' With an 8 hour day a quarter day is 2 hours, so 3 hours gives Fix(1.5) + 1 =
+					' With an 8 hour day a quarter day is 2 hours, so 3 hours gives Ceiling(1.5) =
 					' 2 x 1/4 D.
-					intD = 1 + Fix(((dblResult / 60) / 60) / (dblHoursInDay / 4))
+					intD = Math.Ceiling(((dblResult / 60) / 60) / (dblHoursInDay / 4))
 				Else
 					intD = 0
 				End If
@@ -146,7 +146,7 @@ Partial Public Class frmMain
 				lblTB1 = CStr(intD) & " x 1/4 D"
 			Case 7
 				If dblResult > 0 Then
-					intD = 1 + Fix(((dblResult / 60) / 60) / (dblHoursInDay / 2))
+					intD = Math.Ceiling(((dblResult / 60) / 60) / (dblHoursInDay / 2))
 				Else
 					intD = 0
 				End If
@@ -154,7 +154,7 @@ Partial Public Class frmMain
 				lblTB1 = CStr(intD) & " x 1/2 D"
 			Case 8
 				If dblResult > 0 Then
-					intD = 1 + Fix(((dblResult / 60) / 60) / dblHoursInDay)
+					intD = Math.Ceiling(((dblResult / 60) / 60) / dblHoursInDay)
 				Else
 					intD = 0
 				End If

@@ -337,55 +337,55 @@ Partial Public Class frmMain
                 Case Is = 2
                     If dblSubSeconds(intResult) > 0 Then
                         ' Rounded units charge each started unit. For example, 61 seconds gives
-                        ' Fix(1.0167) + 1 = 2 minutes, each at a sixtieth of the hourly rate. The
-                        ' > 0 test keeps zero time at a charge of 0 rather than one unit.
-                        dblResult = (Fix(dblSubSeconds(intResult) / 60) + 1) * (dbltxtRate(intResult) / 60) 'minutes
+                        ' Ceiling(1.0167) = 2 minutes and 60 seconds 1 minute, each at a sixtieth of
+                        ' the hourly rate. The > 0 test keeps zero time at a charge of 0.
+                        dblResult = Math.Ceiling(dblSubSeconds(intResult) / 60) * (dbltxtRate(intResult) / 60) 'minutes
                     Else
                         dblResult = 0
                     End If
                 Case Is = 3
                     If dblSubSeconds(intResult) > 0 Then
-                        ' For example, 1000 seconds at a rate of 40 gives Fix(1.11) + 1 = 2
+                        ' For example, 1000 seconds at a rate of 40 gives Ceiling(1.11) = 2
                         ' quarter hours at 10 each, so 20.
-                        dblResult = (Fix(dblSubSeconds(intResult) / 900) + 1) * (dbltxtRate(intResult) / 4) 'quarter-hours
+                        dblResult = Math.Ceiling(dblSubSeconds(intResult) / 900) * (dbltxtRate(intResult) / 4) 'quarter-hours
                     Else
                         dblResult = 0
                     End If
                 Case Is = 4
                     If dblSubSeconds(intResult) > 0 Then
-                        dblResult = (Fix(dblSubSeconds(intResult) / 1800) + 1) * (dbltxtRate(intResult) / 2) 'half-hours
+                        dblResult = Math.Ceiling(dblSubSeconds(intResult) / 1800) * (dbltxtRate(intResult) / 2) 'half-hours
                     Else
                         dblResult = 0
                     End If
 
                 Case Is = 5
                     If dblSubSeconds(intResult) > 0 Then
-                        dblResult = (Fix(dblSubSeconds(intResult) / 3600) + 1) * dbltxtRate(intResult) 'hours
+                        dblResult = Math.Ceiling(dblSubSeconds(intResult) / 3600) * dbltxtRate(intResult) 'hours
                     Else
                         dblResult = 0
                     End If
                 Case Is = 6
                     If dblSubSeconds(intResult) > 0 Then
                         ' Day units need dblHoursInDay above zero. With 8 hours in a day, a
-                        ' quarter day is 2 hours. Then 3 hours gives Fix(1.5) + 1 = 2 quarter days
+                        ' quarter day is 2 hours. Then 3 hours gives Ceiling(1.5) = 2 quarter days
                         ' at 8 × rate / 4 each, so 4 × rate.
-                        dblResult = (Fix((dblSubSeconds(intResult) / 3600) / (dblHoursInDay / 4)) + 1) * ((dbltxtRate(intResult) * dblHoursInDay) / 4) 'quarter-days
+                        dblResult = Math.Ceiling((dblSubSeconds(intResult) / 3600) / (dblHoursInDay / 4)) * ((dbltxtRate(intResult) * dblHoursInDay) / 4) 'quarter-days
                     Else
                         dblResult = 0
                     End If
                 Case Is = 7
                     If dblSubSeconds(intResult) > 0 Then
-                        ' With 8 hours in a day, 5 hours gives Fix(5 / 4) + 1 = 2 half days at 4 ×
+                        ' With 8 hours in a day, 5 hours gives Ceiling(5 / 4) = 2 half days at 4 ×
                         ' rate each.
-                        dblResult = (Fix((dblSubSeconds(intResult) / 3600) / (dblHoursInDay / 2)) + 1) * ((dbltxtRate(intResult) * dblHoursInDay) / 2) 'half-days
+                        dblResult = Math.Ceiling((dblSubSeconds(intResult) / 3600) / (dblHoursInDay / 2)) * ((dbltxtRate(intResult) * dblHoursInDay) / 2) 'half-days
                     Else
                         dblResult = 0
                     End If
                 Case Is = 8
                     If dblSubSeconds(intResult) > 0 Then
-                        ' With 8 hours in a day, 10 hours gives Fix(1.25) + 1 = 2 days at 8 × rate
+                        ' With 8 hours in a day, 10 hours gives Ceiling(1.25) = 2 days at 8 × rate
                         ' each.
-                        dblResult = (Fix((dblSubSeconds(intResult) / 3600) / dblHoursInDay) + 1) * (dbltxtRate(intResult) * dblHoursInDay) 'full-days
+                        dblResult = Math.Ceiling((dblSubSeconds(intResult) / 3600) / dblHoursInDay) * (dbltxtRate(intResult) * dblHoursInDay) 'full-days
                     Else
                         dblResult = 0
                     End If
@@ -405,43 +405,43 @@ Partial Public Class frmMain
                     dblResult = (dblSeconds(intResult) / 3600) * dbltxtRate(intResult)
                 Case Is = 2
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix(dblSeconds(intResult) / 60) + 1) * (dbltxtRate(intResult) / 60) 'minutes
+                        dblResult = Math.Ceiling(dblSeconds(intResult) / 60) * (dbltxtRate(intResult) / 60) 'minutes
                     Else
                         dblResult = 0
                     End If
                 Case Is = 3
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix(dblSeconds(intResult) / 900) + 1) * (dbltxtRate(intResult) / 4) 'quarter-hours
+                        dblResult = Math.Ceiling(dblSeconds(intResult) / 900) * (dbltxtRate(intResult) / 4) 'quarter-hours
                     Else
                         dblResult = 0
                     End If
                 Case Is = 4
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix(dblSeconds(intResult) / 1800) + 1) * (dbltxtRate(intResult) / 2) 'half-hours
+                        dblResult = Math.Ceiling(dblSeconds(intResult) / 1800) * (dbltxtRate(intResult) / 2) 'half-hours
                     Else
                         dblResult = 0
                     End If
                 Case Is = 5
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix(dblSeconds(intResult) / 3600) + 1) * dbltxtRate(intResult) 'hours
+                        dblResult = Math.Ceiling(dblSeconds(intResult) / 3600) * dbltxtRate(intResult) 'hours
                     Else
                         dblResult = 0
                     End If
                 Case Is = 6
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix((dblSeconds(intResult) / 3600) / (dblHoursInDay / 4)) + 1) * ((dbltxtRate(intResult) * dblHoursInDay) / 4) 'quarter-days
+                        dblResult = Math.Ceiling((dblSeconds(intResult) / 3600) / (dblHoursInDay / 4)) * ((dbltxtRate(intResult) * dblHoursInDay) / 4) 'quarter-days
                     Else
                         dblResult = 0
                     End If
                 Case Is = 7
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix((dblSeconds(intResult) / 3600) / (dblHoursInDay / 2)) + 1) * ((dbltxtRate(intResult) * dblHoursInDay) / 2) 'half-days
+                        dblResult = Math.Ceiling((dblSeconds(intResult) / 3600) / (dblHoursInDay / 2)) * ((dbltxtRate(intResult) * dblHoursInDay) / 2) 'half-days
                     Else
                         dblResult = 0
                     End If
                 Case Is = 8
                     If dblSeconds(intResult) > 0 Then
-                        dblResult = (Fix((dblSeconds(intResult) / 3600) / dblHoursInDay) + 1) * (dbltxtRate(intResult) * dblHoursInDay) 'full-days
+                        dblResult = Math.Ceiling((dblSeconds(intResult) / 3600) / dblHoursInDay) * (dbltxtRate(intResult) * dblHoursInDay) 'full-days
                     Else
                         dblResult = 0
                     End If

@@ -12,9 +12,8 @@ Partial Public Class frmMain
     Private Sub piccmdOK_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles piccmdOK.MouseDown
 
         ' Only presses whose X lies strictly between 80 and 154 (81 to 153 for whole pixels) act
-        ' on the picture; presses elsewhere on it do nothing. The method has no error handling, so
-        ' an exception from any CDbl below ends it partway: the statements already run stay in
-        ' place, and the frame hiding and list refresh are skipped.
+        ' on the picture; presses elsewhere on it do nothing. The hours and rates are checked as
+        ' numbers before anything is written, so the CDbl calls below do not fail partway.
         If e.X > 80 And e.X < 154 Then
             PlaySound.ClickItem()
             InitPB()
@@ -34,13 +33,20 @@ Partial Public Class frmMain
 
             ' **** DETERMINE IF HOURS IN DAY IS LESS THAN ONE ****
 
-            If CDbl(txtHoursInDay.Text) < 1 Then
+            If Not IsNumeric(txtHoursInDay.Text) OrElse CDbl(txtHoursInDay.Text) < 1 Then
                 MsgBox("The number of hours in the day cannot be less than one. This has been changed to 8.", MsgBoxStyle.Exclamation, "Edit.")
                 ' The arguments mean two decimal places, a leading zero, no parentheses for
                 ' negatives and no digit grouping. Under a decimal-point culture this shows
                 ' "8.00".
                 txtHoursInDay.Text = FormatNumber(8, 2, -1, 0, 0)
             End If
+            For Each txtRate As TextBox In New TextBox() {txtRate1, txtRate2, txtRate3, txtRate4, txtRate5, txtRate6, txtRate7, txtRate8}
+                If Not IsNumeric(txtRate.Text) Then
+                    MsgBox("Each rate must be a number.", MsgBoxStyle.Exclamation, "Edit.")
+                    CloPB()
+                    Exit Sub
+                End If
+            Next
 
             ' IPB receives a rising step number after each stage: 1 and 2 for the task fields, 4
             ' to 18 in steps of 2 for the eight buttons, then 19, 20 and 21 for the closing steps.
@@ -106,9 +112,7 @@ Partial Public Class frmMain
                             "WHERE MainID = " & intLastViewedMainID & _
                             " AND ButtonNo = 1"
                 Else
-                    ' CDbl rejects empty or non-numeric rate text with an InvalidCastException,
-                    ' which stops the save at this button. Buttons before it are already written;
-                    ' later ones are not.
+                    ' The rate text was checked as a number above, so CDbl does not fail here.
                     SQL1 = "UPDATE SubTasks SET DispType = " & intButtonType(1) & ", " & _
                                  "Name = '" & RTrim(txt1.Text) & "', " & _
                                  "Billable = 1, " & _

@@ -48,6 +48,8 @@ Partial Public Class frmMain
         Catch exp As Exception
             MsgBox("The following Error occured: " & exp.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         ' Only this branch resets buttons 1 to 8; the totalling pass adds onto whatever the array
         ' already holds.
@@ -80,6 +82,8 @@ Partial Public Class frmMain
         Catch exp As Exception
             MsgBox("The following Error occured: " & exp.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         System.GC.Collect()
 

@@ -62,11 +62,13 @@ Partial Public Class frmMain
 
         Catch ex As SqlServerCe.SqlCeException
             ' A failure in the first pass leaves boolRECORDEXISTSINTABLE False, so the routine
-            ' takes the no-rows exit below.
+            ' takes the no-rows jump below.
             MsgBox("Database failure occured: " & ex.Message & " is invalid:" & SQL1)
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         'If no entries in database ...
         'subtract most recent thay date to start it..
@@ -91,9 +93,9 @@ Partial Public Class frmMain
 
 
             Loop
-            ' With no rows, or a failed first pass, the routine leaves here. Nothing is drawn and
-            ' strOverViewOutputLines keeps the values from the previous call.
-            Exit Sub
+            ' With no rows, or a failed first pass, the second pass is skipped, and the zero
+            ' totals are drawn and written into strOverViewOutputLines.
+            GoTo SumTheWeek
 
 
         End If
@@ -148,13 +150,13 @@ Partial Public Class frmMain
 
 
                     ' A non-numeric SubStop marks a session that is still running. It counts up to
-                    ' Now and is clipped only at the start of the week, never at datNextMonday.
+                    ' Now and is clipped at the start of the week and at datNextMonday.
                     If dtr("SubStart") < DateToSerialization(datMonday) Then
 
 
-                        ' A start before the week is counted from one second before datMonday. For
-                        ' example, a Sunday start with a Monday 01:00:00 stop counts 3601 seconds.
-                        datPrevTIME = DateAdd("s", -1, datMonday) 'looking at microseconds - 1 s might not work in accuracy to count in DateDiff but still provides 1 s 
+                        ' A start before the week is counted from datMonday. For example, a Sunday
+                        ' start with a Monday 01:00:00 stop counts 3600 seconds.
+                        datPrevTIME = datMonday
 
 
                     Else
@@ -167,9 +169,14 @@ Partial Public Class frmMain
 
 
                     datTIME = Now
+                    If datTIME > datNextMonday Then
+                        datTIME = datNextMonday
+                    End If
                     ' DateDiff with "s" counts whole second boundaries passed, so fractions of a
-                    ' second are dropped.
-                    dblSeconds(intCOLUMN) = dblSeconds(intCOLUMN) + DateDiff("s", datPrevTIME, datTIME)
+                    ' second are dropped. A session that started after the week adds nothing.
+                    If datPrevTIME < datTIME Then
+                        dblSeconds(intCOLUMN) = dblSeconds(intCOLUMN) + DateDiff("s", datPrevTIME, datTIME)
+                    End If
 
 
                 ElseIf Not ((dtr("SubStart") < DateToSerialization(datMonday) And dtr("SubStop") < DateToSerialization(datMonday)) Or (dtr("SubStart") > DateToSerialization(datNextMonday) And dtr("SubStop") > DateToSerialization(datNextMonday))) Then
@@ -178,7 +185,7 @@ Partial Public Class frmMain
                     If dtr("SubStart") < DateToSerialization(datMonday) Then
 
 
-                        datPrevTIME = DateAdd("s", -1, datMonday)
+                        datPrevTIME = datMonday
 
 
                     Else
@@ -193,9 +200,9 @@ Partial Public Class frmMain
                     If dtr("SubStop") > DateToSerialization(datNextMonday) Then
 
 
-                        ' The end is clipped exactly at datNextMonday, while the start is clipped
-                        ' one second before datMonday. A session covering the whole week therefore
-                        ' counts 7 * 86400 + 1 = 604801 seconds.
+                        ' The end is clipped exactly at datNextMonday and the start at datMonday.
+                        ' A session covering the whole week therefore counts 7 * 86400 = 604800
+                        ' seconds.
                         datTIME = datNextMonday
 
 
@@ -222,8 +229,10 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
-
+SumTheWeek:
         'now all second variables contain the seconds for the week 
         '1-7 second for the day to today.
 

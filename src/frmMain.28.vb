@@ -120,6 +120,7 @@ Partial Public Class frmMain
 			' the report is built.
 			objDisplayBitmap_Tick = New Bitmap(STREAM_GENERAL)
 			objDisplay_ReportObject.DrawImage(objDisplayBitmap_Tick, 221, 12)
+			objDisplayBitmap_Tick.Dispose()
 			
 			'UPDATE THE SCREEN.
 			Display_Report()
@@ -145,6 +146,7 @@ Partial Public Class frmMain
 			' after the work ends.
 			objDisplayBitmap_Tick = New Bitmap(STREAM_GENERAL)
 			objDisplay_ReportObject.DrawImage(objDisplayBitmap_Tick, 221, 12)
+			objDisplayBitmap_Tick.Dispose()
 			
 			'UPDATE THE SCREEN.
 			Display_Report()

@@ -40,6 +40,8 @@ Partial Public Class frmMain
             MsgBox("The following Error occured: " & exc.Message & ":" & SQL1)
 
         End Try
+        dtr.Close()
+        cmd.Dispose()
         IPB(3)
         ' With no rows, or if the first read threw, the method leaves with all counters at zero
         ' and draws nothing.
@@ -63,29 +65,35 @@ Partial Public Class frmMain
                 ' drawn.
                 intButtonNo = dtr("ButtonNo")
                 ' A SubStop that is not numeric marks a session still running. It is counted up to
-                ' the current time.
+                ' the current time, but no further than the end of the lblTo day.
                 If IsNumeric(dtr("SubStop")) = False Then
                     Dim datNoticeStart As Date
                     Dim datNoticeEnd As Date
                     ' Starts and stops are compared in serialized form, so DateToSerialization
                     ' must keep dates in order. A session that began before lblFrom is counted
-                    ' from one second before lblFrom. For example, with lblFrom at 00:00, a
-                    ' session running from 23:00 the day before to 01:00 adds 3601 seconds.
+                    ' from lblFrom. For example, with lblFrom at 00:00, a session running from
+                    ' 23:00 the day before to 01:00 adds 3600 seconds.
                     If dtr("SubStart") < (DateToSerialization(CDate(lblFrom.Text))) Then
-                        datNoticeStart = DateAdd("s", -1, CDate(lblFrom.Text))
+                        datNoticeStart = CDate(lblFrom.Text)
                     Else
                         datNoticeStart = SerializationToDate(dtr("SubStart"))
                     End If
 
                     datNoticeEnd = Now()
-                    dblSeconds(intButtonNo) = dblSeconds(intButtonNo) + (DateDiff("s", datNoticeStart, datNoticeEnd))
+                    If datNoticeEnd > DateAdd(DateInterval.Day, 1, CDate(lblTo.Text)) Then
+                        datNoticeEnd = DateAdd(DateInterval.Day, 1, CDate(lblTo.Text))
+                    End If
+                    ' A session that started after the period adds nothing to it.
+                    If datNoticeStart < datNoticeEnd Then
+                        dblSeconds(intButtonNo) = dblSeconds(intButtonNo) + (DateDiff("s", datNoticeStart, datNoticeEnd))
+                    End If
                 ElseIf (dtr("SubStart") < (DateToSerialization(CDate(lblFrom.Text))) And dtr("SubStop") < (DateToSerialization(CDate(lblFrom.Text)))) Or (dtr("SubStart") > (DateToSerialization(DateAdd(DateInterval.Day, 1, CDate(lblTo.Text)))) And dtr("SubStop") > (DateToSerialization(DateAdd(DateInterval.Day, 1, CDate(lblTo.Text))))) Then
 
                 Else
                     Dim datNoticeStart As Date
                     Dim datNoticeEnd As Date
                     If dtr("SubStart") < (DateToSerialization(CDate(lblFrom.Text))) Then
-                        datNoticeStart = DateAdd("s", -1, CDate(lblFrom.Text))
+                        datNoticeStart = CDate(lblFrom.Text)
                     Else
                         datNoticeStart = SerializationToDate(dtr("SubStart"))
                     End If
@@ -106,6 +114,8 @@ Partial Public Class frmMain
             MsgBox("The following Error occured: " & exc.Message & ":" & SQL1)
 
         End Try
+        dtr.Close()
+        cmd.Dispose()
         IPB(5)
         ' Only categories whose intButtonBillable flag is exactly 1 count toward the total time.
         Dim intRunningTotal As Double

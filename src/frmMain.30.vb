@@ -30,6 +30,8 @@ Partial Public Class frmMain
         Catch excep As Exception
             MsgBox("The following Error occured: " & excep.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
 
         'So now, it returns False only if there are no records at all
         If DatePassed = False Then Exit Sub
@@ -57,6 +59,8 @@ Partial Public Class frmMain
         Catch excep As Exception
             MsgBox("The following Error occured: " & excep.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         datMonday = DefaultDate2        'Set datMonday as the first datexm value
         'this code ensures that the users first day ie monday is set correctly
         Do While Weekday(Me.datMonday) <> 2
@@ -135,6 +139,8 @@ Partial Public Class frmMain
         Catch excep As Exception
             MsgBox("The following Error occured: " & excep.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         ' Timer1 is still switched back on when there is nothing to draw.
         If RecordFound = False Then
             Timer1.Enabled = True
@@ -183,6 +189,8 @@ Partial Public Class frmMain
         Catch excep As Exception
             MsgBox("The following Error occured: " & excep.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         RedrawGrid()
     End Sub
     Private Sub picToolbar7_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
@@ -551,6 +559,8 @@ Partial Public Class frmMain
         Catch excep As Exception
             MsgBox("The following Error occured: " & excep.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         If blnActiveSubtaskClicked = True Then
             MsgBox("Please turn a subtask off before attempting to edit it.", MsgBoxStyle.Information, "Edit mode.")
             flgProcessingExistingOverviewClick = False
@@ -587,6 +597,8 @@ Partial Public Class frmMain
         Catch excep As Exception
             MsgBox("The following Error occured: " & excep.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         If flgRecordToEditExists = False Then
             flgProcessingExistingOverviewClick = False
             Exit Sub

@@ -10,6 +10,7 @@ Partial Public Class frmMain
     ''' not pile up.
     ''' </summary>
     Private Sub EditMode_CLS()
+        If objDisplay_EditMode IsNot Nothing Then objDisplay_EditMode.Dispose()
         STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.EditMode.gif")
         objDisplayBitmap_EditMode = New Bitmap(STREAM_GENERAL)
         objDisplay_EditMode = Graphics.FromImage(objDisplayBitmap_EditMode)
@@ -265,6 +266,9 @@ Partial Public Class frmMain
                 objDisplay_Over3Object.DrawLine(penColor12, intX1, intY1 + 11, intX2, intY1 + 11)
                 objDisplay_Over3Object.DrawLine(penColor13, intX1, intY1 + 12, intX2, intY1 + 12)
         End Select
+        For Each penColor As Pen In New Pen() {penColor1, penColor2, penColor3, penColor4, penColor5, penColor6, penColor7, penColor8, penColor9, penColor10, penColor11, penColor12, penColor13}
+            penColor.Dispose()
+        Next
     End Sub
 
     Private Sub ClickedToEditDailyOverview(ByVal iPosX As Integer, ByVal iPosY As Integer)
@@ -309,6 +313,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         ' A running subtask is rejected before any period is looked up.
         If flgOnOrOff = True Then MsgBox("Please turn a subtask off before attempting to edit it.", 64, "Edit mode.") : flgProcessingExistingOverviewClick = False : Exit Sub
 
@@ -342,6 +348,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         ' flgProcessingExistingOverviewClick is cleared only on the early exits. The success path
         ' leaves it unchanged.
         If flgRecordToEditExists = False Then flgProcessingExistingOverviewClick = False : Exit Sub
@@ -389,6 +397,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         If flgOnOrOff = True Then MsgBox("Please turn a subtask off before attempting to edit it.", 64, "Edit mode.") : flgProcessingExistingOverviewClick = False : Exit Sub
 
         dblStartOfSelectedSubTask = 0
@@ -418,6 +428,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox("The following Error occured: " & ex.Message & ":" & SQL1)
         End Try
+        dtr.Close()
+        cmd.Dispose()
         If flgRecordToEditExists = False Then flgProcessingExistingOverviewClick = False : Exit Sub
 
         fraEdit.Visible = True

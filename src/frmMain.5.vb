@@ -62,7 +62,9 @@ Partial Public Class frmMain
             STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.splash.gif")
             picSplash.Image = New Bitmap(STREAM_GENERAL)
             ' The splash gets its own bitmap with a Graphics object kept on it, so it can be drawn
-            ' on while loading continues.
+            ' on while loading continues. The first bitmap has read the stream to its end, so the
+            ' resource is opened again for this one.
+            STREAM_GENERAL = ASM_GENERAL.GetManifestResourceStream("BillableBuddy.splash.gif")
             objDisplayBitmap_SplashObject = New Bitmap(STREAM_GENERAL)
             objDisplay_SplashObject = Graphics.FromImage(objDisplayBitmap_SplashObject)
             picSplash.Image = objDisplayBitmap_SplashObject
@@ -237,6 +239,8 @@ Partial Public Class frmMain
             Do While dtr.Read = True
                 lblSerial.Text = CStr(dtr("SerialNo"))
             Loop
+            dtr.Close()
+            cmd.Dispose()
         End If
     End Sub
 #End Region
@@ -412,58 +416,58 @@ Partial Public Class frmMain
         ' Fill SubTasks table
         ' ButtonNo 1
         Get_CurrentIDALREADYOPEN()
-        ' The rate is sent as quoted text formatted with the current decimal separator, for
-        ' example '0.00' or '0,00'.
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,1," & intStoreMainId & ",'Lunch',0,'" & FormatNumber("0", 2, -1, 0, 0) & "',1)"
+        ' The rate is sent as quoted text with a point for the decimal separator, '0.00', whatever
+        ' the regional settings, as the database reads it.
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,1," & intStoreMainId & ",'Lunch',0,'" & Replace(FormatNumber("0", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 2
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,2," & intStoreMainId & ",'Break',0,'" & FormatNumber("0", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,2," & intStoreMainId & ",'Break',0,'" & Replace(FormatNumber("0", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 3
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,3," & intStoreMainId & ",'Post',0,'" & FormatNumber("0", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,3," & intStoreMainId & ",'Post',0,'" & Replace(FormatNumber("0", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 4
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,4," & intStoreMainId & ",'Meetings',0,'" & FormatNumber("0", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,4," & intStoreMainId & ",'Meetings',0,'" & Replace(FormatNumber("0", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 5
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,5," & intStoreMainId & ",'Clients',1,'" & FormatNumber("5", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,5," & intStoreMainId & ",'Clients',1,'" & Replace(FormatNumber("5", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 6
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,6," & intStoreMainId & ",'Phone',0,'" & FormatNumber("0", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,6," & intStoreMainId & ",'Phone',0,'" & Replace(FormatNumber("0", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 7
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,7," & intStoreMainId & ",'OffSite',0,'" & FormatNumber("0", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,7," & intStoreMainId & ",'OffSite',0,'" & Replace(FormatNumber("0", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************
         ' Fill SubTasks table
         ' ButtonNo 8
         Get_CurrentIDALREADYOPEN()
-        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,8," & intStoreMainId & ",'Misc',1,'" & FormatNumber("8", 2, -1, 0, 0) & "',1)"
+        SQL1 = "INSERT INTO SubTasks(ID,OnOrOff,ButtonNo,MainID,Name,Billable,BillRate,DispType) VALUES (" & iCID & ",0,8," & intStoreMainId & ",'Misc',1,'" & Replace(FormatNumber("8", 2, -1, 0, 0), ",", ".") & "',1)"
         Call ExecuteSQLCommandALREADYOPEN(SQL1)
 
         ' ********************************************************************************************************

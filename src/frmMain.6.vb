@@ -24,6 +24,8 @@ Partial Public Class frmMain
 			MsgBox ("The following Error occured: " & exp.Message & ":" & SQL1)
 
 		End Try
+        dtr.Close()
+        cmd.Dispose()
 
 	End Sub
 	
@@ -161,6 +163,7 @@ Partial Public Class frmMain
 	End Sub
 	
 	Private Sub Reset_AddNew_Types()
+		If objDisplay_TypeObject IsNot Nothing Then objDisplay_TypeObject.Dispose()
 		objDisplay_TypeObject = Graphics.FromImage(objDisplayBitmap_TypeObject)
 		objDisplay_TypeObject.DrawImage(PERSISTENT_BITMAP_TYPE1, 0, 0)
         ' All eight pictures share one bitmap, so drawing on it changes all of them at once.
@@ -309,6 +312,8 @@ Partial Public Class frmMain
 
         End Try
 SkipFndOut: 
+        dtr.Close()
+        cmd.Dispose()
 
 		If bFnd = False Then Exit Sub
 
@@ -337,6 +342,8 @@ SkipFndOut:
         End Try
 ' If no open row was found, sID is still 0 and the update below is aimed at S_ID = 0.
 SkipFndId: 
+        dtr.Close()
+        cmd.Dispose()
 
         'Now add an End record
 

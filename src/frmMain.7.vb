@@ -371,6 +371,7 @@ Partial Public Class frmMain
         ' with whatever was last drawn into it.
         intButUnit(intBut) = intType
 
+        If objDisplay_TypeObject IsNot Nothing Then objDisplay_TypeObject.Dispose()
         Select Case intType
             Case 1
                 objDisplay_TypeObject = Drawing.Graphics.FromImage(objDisplayBitmap_TypeObject)
@@ -684,6 +685,7 @@ Partial Public Class frmMain
     Private Sub GetTheTimeDispType2(ByVal intPic As Integer, ByVal intType As Integer, _
                                    ByVal intBut As Integer)
 
+        If objDisplay_TypeObject IsNot Nothing Then objDisplay_TypeObject.Dispose()
         Select Case intType
             Case 1
                 objDisplay_TypeObject = Drawing.Graphics.FromImage(objDisplayBitmap_TypeObject)
@@ -783,7 +785,7 @@ Partial Public Class frmMain
 
     Private Sub DisplayEditPics(ByVal intBut As Integer)
 
-        Dim j As Drawing.Graphics
+        Dim j As Drawing.Graphics = Nothing
 
         ' A new 35 by 16 bitmap is made on every call. If the stored type is outside 1 to 8, it
         ' stays blank and the box is cleared. Each icon is drawn at its own size from the top-left
@@ -824,6 +826,7 @@ Partial Public Class frmMain
                 j.DrawImage(PERSISTENT_BITMAP_TYPE8, 0, 0)
 
         End Select
+        If j IsNot Nothing Then j.Dispose()
         Select Case intBut
 
             Case 1

@@ -629,10 +629,10 @@ Partial Public Class frmMain
 
                     ' Each of the three passes makes the colour 11 darker per channel and moves
                     ' the strip down one pixel. For example, red goes 255, 244, 233, 222. Channels
-                    ' below 10 are left as they are.
-                    If RGB_R >= 10 Then RGB_R = RGB_R - 11
-                    If RGB_G >= 10 Then RGB_G = RGB_G - 11
-                    If RGB_B >= 10 Then RGB_B = RGB_B - 11
+                    ' below 11 are left as they are.
+                    If RGB_R >= 11 Then RGB_R = RGB_R - 11
+                    If RGB_G >= 11 Then RGB_G = RGB_G - 11
+                    If RGB_B >= 11 Then RGB_B = RGB_B - 11
 
 
                     VariableBrush.Color = Color.FromArgb(RGB_R, RGB_G, RGB_B)
@@ -795,9 +795,9 @@ Partial Public Class frmMain
 
                 For intCounterA = 0 To 2
 
-                    If RGB_R >= 10 Then RGB_R = RGB_R - 11
-                    If RGB_G >= 10 Then RGB_G = RGB_G - 11
-                    If RGB_B >= 10 Then RGB_B = RGB_B - 11
+                    If RGB_R >= 11 Then RGB_R = RGB_R - 11
+                    If RGB_G >= 11 Then RGB_G = RGB_G - 11
+                    If RGB_B >= 11 Then RGB_B = RGB_B - 11
 
 
                     VariableBrush.Color = Color.FromArgb(RGB_R, RGB_G, RGB_B)

@@ -85,9 +85,9 @@ Partial Public Class frmMain
 				' There are three rim passes, each one pixel lower and 11 darker per channel, so
 				' up to 33 darker in all.
 				For intCounterA = 0 To 2 Step 1
-					If RGB_R >= 10 Then RGB_R = RGB_R - 11
-					If RGB_G >= 10 Then RGB_G = RGB_G - 11
-					If RGB_B >= 10 Then RGB_B = RGB_B - 11
+					If RGB_R >= 11 Then RGB_R = RGB_R - 11
+					If RGB_G >= 11 Then RGB_G = RGB_G - 11
+					If RGB_B >= 11 Then RGB_B = RGB_B - 11
 					VariableBrush.Color = Color.FromArgb(RGB_R, RGB_G, RGB_B)
 					objDisplay_Chart3Object.FillRectangle(VariableBrush, CInt(iPCX + iPRX * ChartCosResult) - 1, CInt(iPCY + iPRY * ChartSinResult + intCounterA), 2, 16)
 				Next intCounterA

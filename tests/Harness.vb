@@ -129,6 +129,11 @@ Public Module Harness
         Execute("INSERT INTO SubStartStop(MainID, ButtonNo, SubStart, SubStop, Type) VALUES (@0, @1, @2, @3, 'START')", intMainId, intButton, dblStart, dblStart + intSeconds)
     End Sub
 
+    ''' <summary>One tick of a timer, raised at once so that what it throws fails the test.</summary>
+    Public Sub Tick(ByVal timer As Timer)
+        GetType(Timer).GetMethod("OnTick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(timer, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>The example task, Acme Corp., has ID 2 in a new database.</summary>
     Public Const ACME As Integer = 2
 End Module

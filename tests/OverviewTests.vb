@@ -45,6 +45,16 @@ Public Class OverviewTests
         Assert.Equal(datFirst, Field(form, "datStartThisMonth"))
         Assert.Empty(Messages)
         form.Close()
+
+        ' A task with no recorded time shows its own zero lines, not the last task's.
+        AddTask("Beta", 50)
+        form = Start()
+        Tap(form.picToolbar, 60, 10)
+        Tap(form.picToolbar, 20, 10)            ' back to the main screen
+        form.cmbTask.SelectedItem = "Beta"
+        Tap(form.picToolbar, 60, 10)
+        Assert.Equal("Beta5: " & FormatCurrency(0, 2, -1, 0, 0), CType(Field(form, "strOverViewOutputLines"), String(,))(5, 1))
+        form.Close()
     End Sub
 
     <Fact>

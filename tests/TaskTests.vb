@@ -23,6 +23,16 @@ Public Class TaskTests
         Assert.Single(Query("SELECT * FROM MainTasks", "ID"))
 
         form.txtNameAdd.Text = "Beta"
+        form.txtHoursInDayAdd.Text = ""
+        form.txtAddRate3.Text = "x"
+        Tap(form.piccmdADDTASKCANCEL, 100, 9)   ' no hours and a rate that is no number: nothing is stored
+        Assert.Equal("8.00", form.txtHoursInDayAdd.Text)
+        Assert.Equal("Each rate must be a number.", Messages.Last())
+        Assert.False(form.fraProgressBar.Visible)
+        Assert.Single(Query("SELECT * FROM MainTasks", "ID"))
+        Assert.Equal("Acme Corp.", Query("SELECT * FROM MiscBB", "LastViewed").Single()(0))
+
+        form.txtAddRate3.Text = "0.00"
         form.txtDescAdd.Text = "Second task"
         form.txtHoursInDayAdd.Text = "0.5"
         form.txtSubTextAdd1.Text = "Design"
@@ -66,12 +76,31 @@ Public Class TaskTests
         Tap(form.picCalc, 77, 119)              ' OK
         Assert.False(form.fraCalculatorInput.Visible)
         Assert.Equal("25.00", form.txtAddRate1.Text)
+
+        Click(form.picDisp_txtAddRate1)
+        Tap(form.picCalc, 56, 98)               ' the point alone
+        Tap(form.picCalc, 77, 119)              ' OK
+        Assert.Equal("0.00", form.txtAddRate1.Text)
+
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Click(form.picDisp_txtAddRate1)
+            Tap(form.picCalc, 56, 98)           ' the point key gives a comma here
+            Tap(form.picCalc, 35, 98)           ' +/-
+            Assert.Equal(",", form.txtPayment.Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         form.Close()
     End Sub
 
     <Fact>
     Public Sub EditingTheTaskStoresItsNewValues()
         NewFolder()
+        Start().Close()
+        AddTime(ACME, 5, Now.AddHours(-1), 61)
+        Execute("UPDATE SubTasks SET DispType = 8 WHERE ButtonNo = 5")     ' Clients shows days
         Dim form As frmMain = Start()
         form.MenuItem13.PerformClick()          ' File > Edit Task
         Assert.True(form.fraSetup.Visible)
@@ -80,9 +109,18 @@ Public Class TaskTests
         Assert.Equal("8.00", form.txtHoursInDay.Text)
         Assert.True(form.chk5.Checked)
         Assert.False(form.chk1.Checked)
+        form.txtHoursInDay.Text = "0"           ' while a new day length is typed, a day stays 8 hours
+        Tick(form.Timer1)
+        Assert.Equal("1 Days", Field(form, "lblB05Time"))
         form.txtTaskName.Text = "Acme Ltd"
         form.txt1.Text = "Food"
         form.chk1.Checked = True
+        form.txtRate3.Text = ""
+        Tap(form.piccmdOK, 100, 9)              ' a rate that is no number: nothing is stored
+        Assert.Equal("Each rate must be a number.", Messages.Last())
+        Assert.True(form.fraSetup.Visible)
+        Assert.Equal("Acme Corp.", Query("SELECT * FROM MainTasks", "Name").Single()(0))
+        form.txtRate3.Text = "0.00"
         Tap(form.piccmdOK, 100, 9)
         Assert.False(form.fraSetup.Visible)
         Assert.Equal("Acme Ltd", Query("SELECT * FROM MainTasks", "Name").Single()(0))

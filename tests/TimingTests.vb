@@ -56,14 +56,19 @@ Public Class TimingTests
         NewFolder()
         Start().Close()
         AddTime(ACME, 5, Now.AddHours(-1), 61)  ' Clients, 5.00 an hour, 8 hours a day
+        AddTime(ACME, 8, Now.AddHours(-4), 7200) ' Misc, 8.00 an hour: two hours, whole units up to a quarter day
         Dim form As frmMain = Start()
-        Dim expected = {({"00:00:01:01", 61 / 3600 * 5}), ({"2 Min", 2 * 5 / 60}), ({"1 x 1/4 hr", 1.25}), ({"1 x 1/2 hr", 2.5}),
-                        ({"1 x hr", 5.0}), ({"1 x 1/4 D", 10.0}), ({"1 x 1/2 D", 20.0}), ({"1 Days", 40.0})}
+        Dim expected = {({"00:00:01:01", 61 / 3600 * 5, "00:02:00:00", 16.0}), ({"2 Min", 2 * 5 / 60, "120 Min", 16.0}),
+                        ({"1 x 1/4 hr", 1.25, "8 x 1/4 hr", 16.0}), ({"1 x 1/2 hr", 2.5, "4 x 1/2 hr", 16.0}), ({"1 x hr", 5.0, "2 x hr", 16.0}),
+                        ({"1 x 1/4 D", 10.0, "1 x 1/4 D", 16.0}), ({"1 x 1/2 D", 20.0, "1 x 1/2 D", 32.0}), ({"1 Days", 40.0, "1 Days", 64.0})}
         For Each unit In expected
             Run(600)
             Assert.Equal(unit(0), Field(form, "lblB05Time"))
             Assert.Equal(CDbl(unit(1)), CType(Field(form, "dblButtonAmount"), Double())(5), 6)
+            Assert.Equal(unit(2), Field(form, "lblB08Time"))
+            Assert.Equal(CDbl(unit(3)), CType(Field(form, "dblButtonAmount"), Double())(8), 6)
             Tap(form.picMain, 30, 210)          ' the strip under button 5: next unit
+            Tap(form.picMain, 200, 210)         ' and under button 8
         Next
         form.Close()
     End Sub
