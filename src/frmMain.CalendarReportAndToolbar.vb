@@ -80,8 +80,8 @@ Partial Public Class frmMain
     End Sub
 
     Sub drawmonthname(ByVal iDate As Date)
-        STREAM_generalonthName = MonthName(Month(iDate), True) & " " & Year(iDate)
-        objDisplay_Calendar.DrawString(STREAM_generalonthName, GeneralFont7, BlackBrush, 38, 7)
+        strMonthName = MonthName(Month(iDate), True) & " " & Year(iDate)
+        objDisplay_Calendar.DrawString(strMonthName, GeneralFont7, BlackBrush, 38, 7)
 
     End Sub
 

@@ -198,7 +198,7 @@ Partial Public Class frmMain
 
 	Private Sub Initialise_Graph_Variables()
 		iY0I = 0
-		STREAM_generaloneyScale = ""
+		strMoneyScale = ""
 		iMS = 0
 		dBV = 0
 		dVM = 0
@@ -285,42 +285,42 @@ Partial Public Class frmMain
 		' example, a dBV of 2500 gives steps of 1000. If dBV is zero or less, no scale text is
 		' set.
 		If dBV > 0 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("1", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("1", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 1
 		End If
 		If dBV > 10 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("10", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("10", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 10
 		End If
 		If dBV > 100 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("100", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("100", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 100
 		End If
 		If dBV > 1000 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("1000", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("1000", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 1000
 		End If
 		If dBV > 10000 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("10000", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("10000", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 10000
 		End If
 		If dBV > 100000 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("100000", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("100000", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 100000
 		End If
 		If dBV > 1000000 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("1000000", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("1000000", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 1000000
 		End If
 		If dBV > 10000000 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("10000000", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("10000000", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 10000000
 		End If
 		If dBV > 100000000 Then
-			STREAM_generaloneyScale = "Scale: " & FormatCurrency("100000000", 0, TriState.True, TriState.True, TriState.False) & "'s"
+			strMoneyScale = "Scale: " & FormatCurrency("100000000", 0, TriState.True, TriState.True, TriState.False) & "'s"
 			iMS = 100000000
 		End If
-		If Not STREAM_generaloneyScale = "" Then objDisplay_GraphObject.DrawString(STREAM_generaloneyScale, GeneralFont7, BlackBrush, 4, 4)
+		If Not strMoneyScale = "" Then objDisplay_GraphObject.DrawString(strMoneyScale, GeneralFont7, BlackBrush, 4, 4)
 		
 		'Sort out the scale graduations next
 		

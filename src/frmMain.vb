@@ -182,7 +182,7 @@ Partial Public Class frmMain
 
     Dim intReportPosition As Integer
 
-    Dim STREAM_generalonthName As String
+    Dim strMonthName As String
 
     Dim prevX As Integer, prevY As Integer
     Dim aDayWidth() As Integer
@@ -328,7 +328,7 @@ Partial Public Class frmMain
     Dim intGraphYModCounter As Integer
     Dim iY0I As Integer
     Dim F18 As Boolean
-    Dim STREAM_generaloneyScale As String
+    Dim strMoneyScale As String
     Dim iMS As Integer
     Dim iLBX As Integer
     Dim intMod4Graph As Integer
