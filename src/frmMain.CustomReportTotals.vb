@@ -118,16 +118,16 @@ Partial Public Class frmMain
         cmd.Dispose()
         IPB(5)
         ' Only categories whose intButtonBillable flag is exactly 1 count toward the total time.
-        Dim intRunningTotal As Double
+        Dim dblRunningTotal As Double
         For i = 1 To 8
             If intButtonBillable(i) = 1 Then
-                intRunningTotal = intRunningTotal + dblSeconds(i)
+                dblRunningTotal = dblRunningTotal + dblSeconds(i)
             End If
         Next i
         IPB(6)
         ' GetYDHMS reads dblResult and fills dispD, dispH, dispM and dispS, which are then read
         ' back.
-        dblResult = intRunningTotal
+        dblResult = dblRunningTotal
         GetYDHMS()
 
 

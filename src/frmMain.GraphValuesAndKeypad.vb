@@ -13,8 +13,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub GetValuesForGraph()
         Dim dblTempResult As Double
-        Dim dblEndOfDay As Date
-        Dim dblStartOfDay As Date
+        Dim datEndInWeek As Date
+        Dim datStartInWeek As Date
         Dim flgRecordFound As Boolean
         Dim intNoOfButton As Integer
         'Re-Loading values for graph , because clicking something else fucks them up
@@ -61,33 +61,33 @@ Partial Public Class frmMain
                     If dtr("SubStart") < DateToSerialization(datMonday) Then
                         ' Starts before this Monday are clamped to Monday. For example, an entry
                         ' running since Sunday counts 600 seconds at Monday 00:10:00.
-                        dblStartOfDay = datMonday
+                        datStartInWeek = datMonday
                     Else
-                        dblStartOfDay = SerializationToDate(CDbl(dtr("SubStart")))
+                        datStartInWeek = SerializationToDate(CDbl(dtr("SubStart")))
                     End If
-                    dblEndOfDay = Now
-                    If dblEndOfDay > datNextMonday Then
-                        dblEndOfDay = datNextMonday
+                    datEndInWeek = Now
+                    If datEndInWeek > datNextMonday Then
+                        datEndInWeek = datNextMonday
                     End If
                     ' An entry that started after this week adds nothing to it.
-                    If dblStartOfDay < dblEndOfDay Then
-                        dblSeconds(intNoOfButton) = dblSeconds(intNoOfButton) + DateDiff("s", dblStartOfDay, dblEndOfDay)
+                    If datStartInWeek < datEndInWeek Then
+                        dblSeconds(intNoOfButton) = dblSeconds(intNoOfButton) + DateDiff("s", datStartInWeek, datEndInWeek)
                     End If
                 ElseIf dtr("SubStart") < DateToSerialization(datMonday) And dtr("SubStop") < DateToSerialization(datMonday) Or _
                 dtr("SubStart") > DateToSerialization(datNextMonday) And dtr("SubStop") > DateToSerialization(datNextMonday) Then
                 Else
                     If dtr("SubStart") < DateToSerialization(datMonday) Then
-                        dblStartOfDay = datMonday
+                        datStartInWeek = datMonday
                     Else
-                        dblStartOfDay = SerializationToDate(CDbl(dtr("SubStart")))
+                        datStartInWeek = SerializationToDate(CDbl(dtr("SubStart")))
                     End If
                     If dtr("SubStop") > DateToSerialization(datNextMonday) Then
                         ' Clips the end to next Monday, so time past the week is not counted.
-                        dblEndOfDay = datNextMonday
+                        datEndInWeek = datNextMonday
                     Else
-                        dblEndOfDay = SerializationToDate(CDbl(dtr("SubStop")))
+                        datEndInWeek = SerializationToDate(CDbl(dtr("SubStop")))
                     End If
-                    dblSeconds(intNoOfButton) = dblSeconds(intNoOfButton) + DateDiff("s", dblStartOfDay, dblEndOfDay)
+                    dblSeconds(intNoOfButton) = dblSeconds(intNoOfButton) + DateDiff("s", datStartInWeek, datEndInWeek)
                 End If
             Loop
         Catch caughtExc As SqlCeException

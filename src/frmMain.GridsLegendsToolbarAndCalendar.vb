@@ -6,33 +6,33 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub RedrawGrid2()
-        Dim LightBrush As New System.Drawing.Pen(Color.FromArgb(&HC6, &HBD, &H9C))
+        Dim LightPen As New System.Drawing.Pen(Color.FromArgb(&HC6, &HBD, &H9C))
 
         objDisplay_Over2Object.DrawLine(BlackPen, 62, 32, 62, 143)
         objDisplay_Over2Object.DrawLine(BlackPen, 230, 32, 230, 143)
 
         objDisplay_Over2Object.FillRectangle(WhiteBrush, 231, 32, 5, 111)
-        objDisplay_Over2Object.DrawLine(LightBrush, 236, 32, 236, 143)
+        objDisplay_Over2Object.DrawLine(LightPen, 236, 32, 236, 143)
         objDisplay_Over2Object.FillRectangle(WhiteBrush, 237, 32, 4, 111)
         ' This line must follow the fill at x 237, or the fill would cover it.
         objDisplay_Over2Object.DrawLine(BlackPen, 237, 32, 237, 143)
-        LightBrush.Dispose()
+        LightPen.Dispose()
 
     End Sub
     Private Sub RedrawGrid3()
-        Dim LightBrush As New System.Drawing.Pen(Color.FromArgb(&HC6, &HBD, &H9C))
+        Dim LightPen As New System.Drawing.Pen(Color.FromArgb(&HC6, &HBD, &H9C))
 
 
         objDisplay_Over3Object.DrawLine(BlackPen, 230, 32, 230, 143)
         objDisplay_Over3Object.FillRectangle(WhiteBrush, 231, 32, 5, 111)
-        objDisplay_Over3Object.DrawLine(LightBrush, 236, 32, 236, 143)
+        objDisplay_Over3Object.DrawLine(LightPen, 236, 32, 236, 143)
         objDisplay_Over3Object.FillRectangle(WhiteBrush, 237, 32, 4, 111)
         objDisplay_Over3Object.DrawLine(BlackPen, 237, 32, 237, 143)
-        LightBrush.Dispose()
+        LightPen.Dispose()
 
     End Sub
     Private Sub RedrawGrid()
-        Dim LightBrush As New System.Drawing.Pen(Color.FromArgb(&HC6, &HBD, &H9C))
+        Dim LightPen As New System.Drawing.Pen(Color.FromArgb(&HC6, &HBD, &H9C))
 
         ' These are the vertical dividers at x 62, 182 and 230. RedrawGrid2 omits 182, and
         ' RedrawGrid3 keeps only 230.
@@ -41,10 +41,10 @@ Partial Public Class frmMain
         objDisplay_Over1Object.DrawLine(BlackPen, 230, 32, 230, 143)
 
         objDisplay_Over1Object.FillRectangle(WhiteBrush, 231, 32, 5, 111)
-        objDisplay_Over1Object.DrawLine(LightBrush, 236, 32, 236, 143)
+        objDisplay_Over1Object.DrawLine(LightPen, 236, 32, 236, 143)
         objDisplay_Over1Object.FillRectangle(WhiteBrush, 237, 32, 4, 111)
         objDisplay_Over1Object.DrawLine(BlackPen, 237, 32, 237, 143)
-        LightBrush.Dispose()
+        LightPen.Dispose()
 
     End Sub
     Private Sub DrawOverviewBoxes3()

@@ -56,7 +56,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub Get_Edit_Task_Details()
         Dim i As Integer
-        Dim X As Integer
+        Dim intBillable As Integer
         picMain_CLS()
 
         SQL1 = "SELECT * FROM MiscBB"
@@ -118,7 +118,7 @@ Partial Public Class frmMain
             While dtr.Read()
 
                 intButton_On_Flag(i) = dtr("OnOROff")
-                X = dtr("Billable")
+                intBillable = dtr("Billable")
 
                 ' Only 1 counts as on; any other stored value takes the off branch.
                 If intButton_On_Flag(i) = 1 Then
@@ -205,7 +205,7 @@ Partial Public Class frmMain
 
                 ' Billable is folded to 0 or 1: zero unchecks the box, and any nonzero value
                 ' checks it and stores 1.
-                If X = 0 Then
+                If intBillable = 0 Then
                     Select Case i
                         Case 1
                             chk1.Checked = False

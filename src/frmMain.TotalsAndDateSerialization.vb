@@ -118,7 +118,7 @@ Partial Public Class frmMain
     'time in other parts of the program. It has been written so that a date before 1.1.2000 could cause problems
     'but the app expires before then anyway
     Private Function DateToSerialization(ByVal strDate As String) As Double
-        Dim dlbDateSerial As Double
+        Dim dblDateSerial As Double
         Dim lngDaysSince2000 As Long
         Dim lngHour As Long
         Dim lngMinute As Long
@@ -140,21 +140,21 @@ Partial Public Class frmMain
 
 
         ' For example, 2 Jan 2000 01:02:03 gives 1*86400 + 3600 + 120 + 3 = 90123.
-        dlbDateSerial = lngDaysSince2000 * 24 * 60 * 60
-        dlbDateSerial += lngHour * 60 * 60
-        dlbDateSerial += lngMinute * 60
-        dlbDateSerial += lngSecond
+        dblDateSerial = lngDaysSince2000 * 24 * 60 * 60
+        dblDateSerial += lngHour * 60 * 60
+        dblDateSerial += lngMinute * 60
+        dblDateSerial += lngSecond
 
-        DateToSerialization = dlbDateSerial
+        DateToSerialization = dblDateSerial
 
     End Function
 
-    Private Function SerializationToDate(ByVal lngSerialization As Double) As Date
+    Private Function SerializationToDate(ByVal dblSerialization As Double) As Date
 
         Dim datDate As Date
 
         ' This is the inverse of DateToSerialization and must use the same epoch.
-        datDate = DateAdd(DateInterval.Second, lngSerialization, CDate("01/01/2000"))
+        datDate = DateAdd(DateInterval.Second, dblSerialization, CDate("01/01/2000"))
         SerializationToDate = datDate
 
     End Function
