@@ -23,7 +23,7 @@ Partial Public Class frmMain
 	Sub Draw_The_Buttons()
 		'Draw labels on the eight buttons
 
-		strTemp2 = F_B(1)
+		strTemp2 = ButtonName(1)
 		' A button with a blank or all-space caption gets no label drawn.
 		If RTrim(txt1.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
@@ -32,44 +32,44 @@ Partial Public Class frmMain
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 10 + (48 - GeneralStringWidth.Width) / 2, 115)
 		End If
 
-		strTemp2 = F_B(2)
+		strTemp2 = ButtonName(2)
 		If RTrim(txt2.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 67 + (48 - GeneralStringWidth.Width) / 2, 115)
 		End If
 
-		strTemp2 = F_B(3)
+		strTemp2 = ButtonName(3)
 		If RTrim(txt3.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 124 + (48 - GeneralStringWidth.Width) / 2, 115)
 		End If
 
-		strTemp2 = F_B(4)
+		strTemp2 = ButtonName(4)
 		If RTrim(txt4.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 181 + (48 - GeneralStringWidth.Width) / 2, 115)
 		End If
 
 		'row 2
-		strTemp2 = F_B(5)
+		strTemp2 = ButtonName(5)
 		If RTrim(txt5.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 10 + (48 - GeneralStringWidth.Width) / 2, 185)
 		End If
 
-		strTemp2 = F_B(6)
+		strTemp2 = ButtonName(6)
 		If RTrim(txt6.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 67 + (48 - GeneralStringWidth.Width) / 2, 185)
 		End If
 
-		strTemp2 = F_B(7)
+		strTemp2 = ButtonName(7)
 		If RTrim(txt7.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 124 + (48 - GeneralStringWidth.Width) / 2, 185)
 		End If
 
-		strTemp2 = F_B(8)
+		strTemp2 = ButtonName(8)
 		If RTrim(txt8.Text) <> "" Then
 			GeneralStringWidth = objDisplay_MainObject.MeasureString(strTemp2, GeneralFontBold8)
 			objDisplay_MainObject.DrawString(strTemp2, GeneralFontBold8, WhiteBrush, 181 + (48 - GeneralStringWidth.Width) / 2, 185)

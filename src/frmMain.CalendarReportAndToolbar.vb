@@ -547,7 +547,7 @@ Partial Public Class frmMain
                 PlaySound.MenuPop()
 
                 ' Turn of current Soft Key highlight
-                H_A_F()
+                HideAllFrames()
 
             End If
 
@@ -592,7 +592,7 @@ Partial Public Class frmMain
                 picOver1.Visible = True
 
                 ' Turn of current Soft Key highlight
-                H_A_F()
+                HideAllFrames()
 
 
                 fraOverview.Visible = True
@@ -641,7 +641,7 @@ Partial Public Class frmMain
                 PlaySound.MenuPop()
 
                 ' Turn of current Soft Key highlight
-                H_A_F()
+                HideAllFrames()
 
 
                 If flgCONTROL_REPORTS_SCREEN_INITIALISED = False Then
@@ -688,7 +688,7 @@ Partial Public Class frmMain
                 PlaySound.MenuPop()
 
                 ' Turn of current Soft Key highlight
-                H_A_F()
+                HideAllFrames()
 
 
                 If flgCONTROL_GRAPHS_SCREEN_INITIALISED = False Then
@@ -745,7 +745,7 @@ Partial Public Class frmMain
                 PlaySound.MenuPop()
 
                 ' Turn of current Soft Key highlight
-                H_A_F()
+                HideAllFrames()
 
 
                 If flgCONTROL_CHARTS_SCREEN_INITIALISED = False Then

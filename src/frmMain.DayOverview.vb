@@ -5,7 +5,7 @@ Partial Public Class frmMain
 #Region "global variables"
 
 #End Region
-#Region "Overview3 - Totals"
+#Region "Overview2 - Totals"
 
     ''' <summary>
     ''' Builds the day's totals for the task in intLastViewedMainID. It fills dblSeconds per button,
@@ -284,7 +284,7 @@ TotalTheDay:
     End Sub
 
 #End Region
-#Region "Overview3 - Box"
+#Region "Overview2 - Box"
 
     ''' <summary>
     ''' Draws one timeline bar for every start/stop row of the task, then redraws the grid.

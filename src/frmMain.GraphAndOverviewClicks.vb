@@ -9,7 +9,7 @@ Imports Microsoft.Win32
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
     Private Sub Draw_Graph()
-        F18 = True  ' Warning
+        flgFirstBar = True
         Graph_CLS()
         Initialise_Graph_Variables()        'set all values =0
         Dim DefaultDate1 As Date            'Holds the default date
@@ -262,7 +262,7 @@ Partial Public Class frmMain
             picOver2.Visible = 1 'True
             fraOverview.Left = 0
             fraOverview.Top = 0
-            H_A_F()
+            HideAllFrames()
             fraOverview.Visible = 1 'True
             fraOverview.BringToFront()
             InitPB()
@@ -285,7 +285,7 @@ Partial Public Class frmMain
             picOver3.Visible = 1 ' True
             fraOverview.Left = 0
             fraOverview.Top = 0
-            H_A_F()
+            HideAllFrames()
             fraOverview.Visible = 1 'True
             fraOverview.BringToFront()
             InitPB()
@@ -370,7 +370,7 @@ Partial Public Class frmMain
             picOver1.Visible = 1 ' True
             fraOverview.Left = 0
             fraOverview.Top = 0
-            H_A_F()
+            HideAllFrames()
             fraOverview.Visible = 1 'True
             fraOverview.BringToFront()
             InitPB()
@@ -389,7 +389,7 @@ Partial Public Class frmMain
             picOver1.Visible = 0 'False
             picOver2.Visible = 0 'False
             picOver3.Visible = 1 'True
-            H_A_F()
+            HideAllFrames()
             fraOverview.Visible = 1 'True
             fraOverview.BringToFront()
 
@@ -467,7 +467,7 @@ Partial Public Class frmMain
             picOver1.Visible = 0 'False
             picOver3.Visible = 0 'False
             picOver2.Visible = 1 'True
-            H_A_F()
+            HideAllFrames()
             fraOverview.Visible = 1 'True
             fraOverview.BringToFront()
             InitPB()
@@ -486,7 +486,7 @@ Partial Public Class frmMain
             picOver2.Visible = 0 ' False
             picOver3.Visible = 0 'False
             picOver1.Visible = 1 'True
-            H_A_F()
+            HideAllFrames()
             fraOverview.Visible = 1 'True
             fraOverview.BringToFront()
             InitPB()

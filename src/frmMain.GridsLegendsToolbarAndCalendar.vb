@@ -53,7 +53,7 @@ Partial Public Class frmMain
         Dim intYBegin As Integer
         Dim intYEnd As Integer
 
-        Dim blSomething As Boolean
+        Dim blnRecordFound As Boolean
         DisplayOverviewDateNavigation(3)
         ' This first pass only checks whether any row exists. With none, Timer1 is enabled and
         ' neither the bars nor the grid are drawn. ExecuteReader sits outside the Try, so its
@@ -65,7 +65,7 @@ Partial Public Class frmMain
         ' grid is still painted.
         Try
             While dtr.Read()
-                blSomething = True
+                blnRecordFound = True
                 Exit While
             End While
         Catch exsql As SqlCeException
@@ -75,7 +75,7 @@ Partial Public Class frmMain
         End Try
         dtr.Close()
         cmd.Dispose()
-        If blSomething = False Then
+        If blnRecordFound = False Then
             Timer1.Enabled = True
             Exit Sub
         End If
@@ -268,7 +268,7 @@ Partial Public Class frmMain
         If e.X >= 168 And e.X <= 190 And e.Y >= 214 And e.Y <= 232 Then
 
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart3.Visible = True
             fraChart3.BringToFront()
             InitPB()
@@ -277,7 +277,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 191 And e.X <= 215 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart.Visible = True
             fraChart.BringToFront()
             InitPB()
@@ -286,7 +286,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart2.Visible = True
             fraChart2.BringToFront()
             InitPB()
@@ -300,7 +300,7 @@ Partial Public Class frmMain
         If e.X >= 168 And e.X <= 190 And e.Y >= 214 And e.Y <= 232 Then
 
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart3.Visible = True
             fraChart3.BringToFront()
             InitPB()
@@ -309,7 +309,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 191 And e.X <= 215 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart.Visible = True
             fraChart.BringToFront()
             InitPB()
@@ -318,7 +318,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart2.Visible = True
             fraChart2.BringToFront()
             InitPB()
@@ -332,7 +332,7 @@ Partial Public Class frmMain
         If e.X >= 168 And e.X <= 190 And e.Y >= 214 And e.Y <= 232 Then
 
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart3.Visible = True
             fraChart3.BringToFront()
             InitPB()
@@ -341,7 +341,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 191 And e.X <= 215 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart.Visible = True
             fraChart.BringToFront()
             InitPB()
@@ -350,7 +350,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart2.Visible = True
             fraChart2.BringToFront()
             InitPB()
@@ -365,7 +365,7 @@ Partial Public Class frmMain
         If e.X >= 168 And e.X <= 190 And e.Y >= 214 And e.Y <= 232 Then
 
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart3.Visible = True
             fraChart3.BringToFront()
             InitPB()
@@ -374,7 +374,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 191 And e.X <= 215 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart.Visible = True
             fraChart.BringToFront()
             InitPB()
@@ -383,7 +383,7 @@ Partial Public Class frmMain
         End If
         If e.X >= 216 And e.X <= 240 And e.Y >= 214 And e.Y <= 232 Then
             PlaySound.MenuPop()
-            H_A_F()
+            HideAllFrames()
             fraChart2.Visible = True
             fraChart2.BringToFront()
             InitPB()

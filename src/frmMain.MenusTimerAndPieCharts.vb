@@ -326,7 +326,7 @@ Partial Public Class frmMain
         'The Buttons Name
         'The time spent on this button in TODAY / WEEK / MONTH
         'The amount earned button in TODAY / WEEK MONTH
-        strTemp2 = F_B(1)
+        strTemp2 = ButtonName(1)
         ' A task's line is drawn only when its name box is not blank. Each name is drawn twice:
         ' once in the single column at y 34 to 132 (14 pixels apart), and once in the two-column
         ' block below, tasks 1 to 4 at x 11 and tasks 5 to 8 at x 124.
@@ -336,49 +336,49 @@ Partial Public Class frmMain
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 147)
         End If
 
-        strTemp2 = F_B(2)
+        strTemp2 = ButtonName(2)
         If RTrim(Me.txt2.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 48)
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 159)
         End If
 
-        strTemp2 = F_B(3)
+        strTemp2 = ButtonName(3)
         If RTrim(Me.txt3.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 62)
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 171)
         End If
 
-        strTemp2 = F_B(4)
+        strTemp2 = ButtonName(4)
         If RTrim(Me.txt4.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 76)
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 183)
         End If
 
-        strTemp2 = F_B(5)
+        strTemp2 = ButtonName(5)
         If RTrim(Me.txt5.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 90)
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 124, 147)
         End If
 
-        strTemp2 = F_B(6)
+        strTemp2 = ButtonName(6)
         If RTrim(Me.txt6.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 104)
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 124, 159)
         End If
 
-        strTemp2 = F_B(7)
+        strTemp2 = ButtonName(7)
         If RTrim(Me.txt7.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 118)
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 124, 171)
         End If
 
-        strTemp2 = F_B(8)
+        strTemp2 = ButtonName(8)
         If RTrim(Me.txt8.Text) <> "" Then
             'Only display if not empty
             objDisplay_Over1Object.DrawString(strTemp2, GeneralFont7, BlackBrush, 11, 132)

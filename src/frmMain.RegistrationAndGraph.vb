@@ -9,7 +9,7 @@ Partial Public Class frmMain
 	
 	'Variables
 	
-	Private Sub H_A_F()
+	Private Sub HideAllFrames()
 		System.GC.Collect()
 		fraChart.Visible = False
 		fraChart2.Visible = False
@@ -404,10 +404,10 @@ Partial Public Class frmMain
 		
 		objDisplay_GraphObject.FillRectangle(GraphBrushMedium, iXS, iY, 7, iYH)
 		
-		' Setting F18 before the first bar skips the connecting line, because there is no previous
+		' Setting flgFirstBar before the first bar skips the connecting line, because there is no previous
 		' bar yet.
-		If F18 = True Then
-			F18 = False
+		If flgFirstBar = True Then
+			flgFirstBar = False
 		Else
 			'draw in line and red mark
 			objDisplay_GraphObject.DrawLine(BlackPen, iLBX, iLBY, iXS + 3, iY + iYH - 1)

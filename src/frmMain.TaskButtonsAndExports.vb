@@ -33,7 +33,7 @@ Partial Public Class frmMain
 	''' strTemp is a shared field. For a number outside 1 to 8 the function returns whatever strTemp
 	''' last held.
 	''' </summary>
-	Public Function F_B(ByVal iB As Integer) 'b=button number
+	Public Function ButtonName(ByVal iB As Integer) 'b=button number
 
 		Select Case iB
 			Case 1
@@ -55,7 +55,7 @@ Partial Public Class frmMain
 				
 		End Select
 		
-		F_B = strTemp
+		ButtonName = strTemp
 		
 	End Function
 	

@@ -327,7 +327,7 @@ Partial Public Class frmMain
 
     Dim intGraphYModCounter As Integer
     Dim iY0I As Integer
-    Dim F18 As Boolean
+    Dim flgFirstBar As Boolean
     Dim strMoneyScale As String
     Dim iMS As Integer
     Dim iLBX As Integer
