@@ -304,8 +304,8 @@ Partial Public Class frmMain
 		iPRX = 115 'radius of x axis for pie
 
 		'INITIALIZE PRECENTAGES
-		intPieX = CInt(iPCX)
-		intPieY = CInt(iPCY)
+		intPieX = iPCX
+		intPieY = iPCY
 		dPSF = 0
 		Chart3_CLS()
 

@@ -65,7 +65,6 @@ Partial Public Class frmMain
         Dim intHours As Integer
         Dim intMinutes As Integer
         Dim intSeconds As Integer
-        Dim strAnswer As String
 
         ' The years use a 365-day year (31536000 s) and are dropped from the output, so days wrap
         ' at 365. Example: 90061 s gives 01:01:01:01.
@@ -97,8 +96,7 @@ Partial Public Class frmMain
         Else : strS = CStr(intSeconds)
         End If
 
-        strAnswer = strD & ":" & strH & ":" & strM & ":" & strS
-        Return strAnswer
+        Return strD & ":" & strH & ":" & strM & ":" & strS
     End Function
 
     ''' <summary>

@@ -397,7 +397,7 @@ Partial Public Class frmMain
         REM the contents of the same as contained in the Field Captions 
 
         REM CodeField 1
-        strTemp2 = CStr((ButtonName(1)))
+        strTemp2 = ButtonName(1)
         If RTrim(txt1.Text) <> "" Then
             ' List rows fall at y = 34 + 14 per field, so field 8 sits at 132. Legend rows fall at
             ' y = 147 + 12 per field within a column.
@@ -406,7 +406,7 @@ Partial Public Class frmMain
         End If
 
         REM Codefield 2
-        strTemp2 = CStr((ButtonName(2)))
+        strTemp2 = ButtonName(2)
         If RTrim(txt2.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 48)
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 159)
@@ -414,14 +414,14 @@ Partial Public Class frmMain
 
 
         REM Codefield 3
-        strTemp2 = CStr((ButtonName(3)))
+        strTemp2 = ButtonName(3)
         If RTrim(txt3.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 62)
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 171)
         End If
 
         REM CodeField 4
-        strTemp2 = CStr((ButtonName(4)))
+        strTemp2 = ButtonName(4)
         If RTrim(txt4.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 76)
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 183)
@@ -429,7 +429,7 @@ Partial Public Class frmMain
 
 
         REM CodeField 5
-        strTemp2 = CStr((ButtonName(5)))
+        strTemp2 = ButtonName(5)
         If RTrim(txt5.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 90)
             ' Fields 5 to 8 form the second legend column at x = 124, on the same rows as fields 1
@@ -438,21 +438,21 @@ Partial Public Class frmMain
         End If
 
         REM CodeField 6
-        strTemp2 = CStr((ButtonName(6)))
+        strTemp2 = ButtonName(6)
         If RTrim(txt6.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 104)
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 159)
         End If
 
         REM CodeField 7
-        strTemp2 = CStr((ButtonName(7)))
+        strTemp2 = ButtonName(7)
         If RTrim(txt7.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 118)
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 171)
         End If
 
         REM CodeField 8
-        strTemp2 = CStr((ButtonName(8)))
+        strTemp2 = ButtonName(8)
         If RTrim(txt8.Text) <> "" Then
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 132)
             objDisplay_Over2Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 183)
@@ -479,51 +479,51 @@ Partial Public Class frmMain
         REM the contents of the same as contained in the Field Captions 
 
         REM CodeField 1
-        strTemp2 = CStr((ButtonName(1)))
+        strTemp2 = ButtonName(1)
         If RTrim(txt1.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 147)
         End If
 
         REM Codefield 2
-        strTemp2 = CStr((ButtonName(2)))
+        strTemp2 = ButtonName(2)
         If RTrim(txt2.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 159)
         End If
 
 
         REM Codefield 3
-        strTemp2 = CStr((ButtonName(3)))
+        strTemp2 = ButtonName(3)
         If RTrim(txt3.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 171)
         End If
 
         REM CodeField 4
-        strTemp2 = CStr((ButtonName(4)))
+        strTemp2 = ButtonName(4)
         If RTrim(txt4.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 11, 183)
         End If
 
 
         REM CodeField 5
-        strTemp2 = CStr((ButtonName(5)))
+        strTemp2 = ButtonName(5)
         If RTrim(txt5.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 147)
         End If
 
         REM CodeField 6
-        strTemp2 = CStr((ButtonName(6)))
+        strTemp2 = ButtonName(6)
         If RTrim(txt6.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 159)
         End If
 
         REM CodeField 7
-        strTemp2 = CStr((ButtonName(7)))
+        strTemp2 = ButtonName(7)
         If RTrim(txt7.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 171)
         End If
 
         REM CodeField 8
-        strTemp2 = CStr((ButtonName(8)))
+        strTemp2 = ButtonName(8)
         If RTrim(txt8.Text) <> "" Then
             objDisplay_Over3Object.DrawString(strTemp2, GeneralFont7, (BlackBrush), 124, 183)
         End If

@@ -262,13 +262,6 @@ Partial Public Class frmMain
         Dim cmdThis As New SqlServerCe.SqlCeCommand
 
         Try
-        Catch eb As SqlServerCe.SqlCeException
-
-        Catch e As Exception
-
-        End Try
-
-        Try
             cmdThis.CommandText = strSQL
             cmdThis.Connection = cn
             cmdThis.CommandType = CommandType.Text

@@ -390,8 +390,7 @@ SkipFndId:
 
         sFileLaunch = CurDirectory & "\indexUK.htm"
 
-        Dim NA As String = "iexplore"
-        CreateProcess(NA, sFileLaunch, CType(0, IntPtr), CType(0, IntPtr), False, 0, CType(0, IntPtr), CType(0, IntPtr), CType(0, IntPtr), CType(0, IntPtr))
+        CreateProcess("iexplore", sFileLaunch, CType(0, IntPtr), CType(0, IntPtr), False, 0, CType(0, IntPtr), CType(0, IntPtr), CType(0, IntPtr), CType(0, IntPtr))
    
 	End Sub
 	

@@ -151,11 +151,8 @@ Partial Public Class frmMain
 
     Private Function SerializationToDate(ByVal dblSerialization As Double) As Date
 
-        Dim datDate As Date
-
         ' This is the inverse of DateToSerialization and must use the same epoch.
-        datDate = DateAdd(DateInterval.Second, dblSerialization, CDate("01/01/2000"))
-        SerializationToDate = datDate
+        SerializationToDate = DateAdd(DateInterval.Second, dblSerialization, CDate("01/01/2000"))
 
     End Function
 
