@@ -35,7 +35,7 @@ Partial Public Class frmMain
             ' spaces are kept and stored.
             If RTrim(txtNameAdd.Text) = "" Then
                 MsgBox("The task must have a name.", MsgBoxStyle.Exclamation, "Add new task.")
-                ' Every exit after InitPB calls CloPB, like the normal exit at 287. Keep them
+                ' Every exit after InitPB calls CloPB, like the normal exit at the end. Keep them
                 ' paired when adding new exits.
                 CloPB()
                 Exit Sub
@@ -84,7 +84,7 @@ Partial Public Class frmMain
             intStoreMainId = iCID
             IPB(3)
             ' From here on, both the ID fetch and the execute use the ALREADYOPEN variants, unlike
-            ' the task insert at 89 and 99.
+            ' the task insert above.
             Get_CurrentIDALREADYOPEN()
             If flgEuropeanAmountFormat = True Then
                 ' Each subtask row starts with OnOrOff 0. Billable is CInt of the check box, so a
@@ -252,7 +252,7 @@ Partial Public Class frmMain
             IPB(19)
 
             fraAddNew.Visible = False
-            ' flgLoading stays True until 286, so anything that checks it sees the form as loading
+            ' flgLoading stays True until the end, so anything that checks it sees the form as loading
             ' for the whole refresh.
             flgLoading = True
             Clear_Fields_For_Next_Time()
