@@ -25,7 +25,7 @@ Partial Public Class frmMain
 
         ' Weekday with FirstDayOfWeek.System returns 1 to 7, so cell 0 is always blank and the 1st
         ' sits in cell 1 to 7.
-        nFirstDay = Weekday(DateSerial(Year(iDate), Month(iDate), 1), 0)
+        nFirstDay = Weekday(DateSerial(Year(iDate), Month(iDate), 1), FirstDayOfWeek.System)
         ' store each of the dates into the array that we can use later
         ' when calculating what date of the month the user selected
 
@@ -70,7 +70,7 @@ Partial Public Class frmMain
             ' WeekdayName with FirstDayOfWeek.System starts at the same weekday as the Weekday
             ' call that places day 1, so the headers line up with the grid columns, which are also
             ' 17 pixels apart.
-            strDayName = WeekdayName(ii, True, 0)
+            strDayName = WeekdayName(ii, True, FirstDayOfWeek.System)
             ' 3 chars to 1 char
             strDayName = Mid(strDayName, 1, 1)
 
@@ -247,18 +247,18 @@ Partial Public Class frmMain
         'Creates a report for a user defined period (custom)
 
         If lblFrom.Text = "From" Then
-            MsgBox("Please select a start date for the Custom Task Report by clicking the FROM button.", 48, "Custom Report.")
+            MsgBox("Please select a start date for the Custom Task Report by clicking the FROM button.", MsgBoxStyle.Exclamation, "Custom Report.")
             Exit Sub
         End If
 
         If lblTo.Text = "To" Then
-            MsgBox("Please select an end date for the Custom Task Report by clicking the TO button.", 48, "Custom Report.")
+            MsgBox("Please select an end date for the Custom Task Report by clicking the TO button.", MsgBoxStyle.Exclamation, "Custom Report.")
             Exit Sub
         End If
 
         ' Equal dates pass and give a one-day report.
         If CDate(lblFrom.Text) > CDate(lblTo.Text) Then
-            MsgBox("Please select a finish date after the start date for this Custom Task Report.", 48, "Custom Report.")
+            MsgBox("Please select a finish date after the start date for this Custom Task Report.", MsgBoxStyle.Exclamation, "Custom Report.")
             Exit Sub
         End If
 
@@ -364,7 +364,7 @@ Partial Public Class frmMain
 
 
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
-        MsgBox("Billable Buddy V4.05" & Chr(10) & Chr(13) & "(C) 2006" & Chr(10) & Chr(13) & "Northwind Pocket Tools" & Chr(10) & Chr(13) & "http://www.pocketapps.example", 64, "About")
+        MsgBox("Billable Buddy V4.05" & Chr(10) & Chr(13) & "(C) 2006" & Chr(10) & Chr(13) & "Northwind Pocket Tools" & Chr(10) & Chr(13) & "http://www.pocketapps.example", MsgBoxStyle.Information, "About")
     End Sub
 
     Private Sub picCal_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picCal.MouseDown

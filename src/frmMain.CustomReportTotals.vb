@@ -147,16 +147,16 @@ Partial Public Class frmMain
 
             ' FormatCurrency here uses 2 decimals and a leading zero, with no parentheses for
             ' negatives and no digit grouping.
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
             ' strLine(n + 1) holds category n as "name, amount, - ,D:H:M:S". strLine(10) and
             ' strLine(11) hold the two totals.
-            strLine(2) = txt1.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            strLine(2) = txt1.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
             ' A category that is not billable still shows its time, but its amount is drawn as
             ' zero and is left out of dblTotalSales.
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(2) = txt1.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(2) = txt1.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
         ' dblResult is replaced with seconds only after the amount has been drawn and added.
         ' Swapping these steps would draw the time as money.
@@ -170,12 +170,12 @@ Partial Public Class frmMain
         If intButtonBillable(2) = 1 Then
             GET_dblRESULT_RANGE(2)
 
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(3) = txt2.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(3) = txt2.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(3) = txt2.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(3) = txt2.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
         dblResult = dblSeconds(2)
         GetYDHMS()
@@ -187,12 +187,12 @@ Partial Public Class frmMain
         If intButtonBillable(3) = 1 Then
             GET_dblRESULT_RANGE(3)
 
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(4) = txt3.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(4) = txt3.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            strLine(4) = txt3.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(4) = txt3.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
         End If
         dblResult = dblSeconds(3)
         GetYDHMS()
@@ -204,12 +204,12 @@ Partial Public Class frmMain
         If intButtonBillable(4) = 1 Then
             GET_dblRESULT_RANGE(4)
 
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(5) = txt4.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(5) = txt4.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            strLine(5) = txt4.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(5) = txt4.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
         End If
         dblResult = dblSeconds(4)
         GetYDHMS()
@@ -221,12 +221,12 @@ Partial Public Class frmMain
         If intButtonBillable(5) = 1 Then
             GET_dblRESULT_RANGE(5)
 
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(6) = txt5.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(6) = txt5.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            strLine(6) = txt5.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(6) = txt5.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
         End If
         dblResult = dblSeconds(5)
         GetYDHMS()
@@ -238,12 +238,12 @@ Partial Public Class frmMain
         If intButtonBillable(6) = 1 Then
             GET_dblRESULT_RANGE(6)
 
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(7) = txt6.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(7) = txt6.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            strLine(7) = txt6.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(7) = txt6.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
         End If
         dblResult = dblSeconds(6)
         GetYDHMS()
@@ -255,12 +255,12 @@ Partial Public Class frmMain
         If intButtonBillable(7) = 1 Then
             GET_dblRESULT_RANGE(7)
 
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(8) = txt7.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(8) = txt7.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            strLine(8) = txt7.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(8) = txt7.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
         End If
         dblResult = dblSeconds(7)
         GetYDHMS()
@@ -271,12 +271,12 @@ Partial Public Class frmMain
         objDisplay_ReportResults.DrawString(txt8.Text & ": ", GeneralFont7, BlackBrush, 5, intReportPosition * 14)
         If intButtonBillable(8) = 1 Then
             GET_dblRESULT_RANGE(8)
-            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
-            strLine(9) = txt8.Text & ", " & FormatCurrency(dblResult, 2, True, 0, 0)
+            objDisplay_ReportResults.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(9) = txt8.Text & ", " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalSales = dblTotalSales + dblResult
         Else
-            strLine(9) = txt8.Text & ", " & FormatCurrency(0, 2, True, 0, 0)
-            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, True, 0, 0), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
+            strLine(9) = txt8.Text & ", " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            objDisplay_ReportResults.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), GeneralFont7, BlackBrush, intReportPositionX, intReportPosition * 14)
         End If
         dblResult = dblSeconds(8)
         GetYDHMS()
@@ -285,7 +285,7 @@ Partial Public Class frmMain
         intReportPosition = intReportPosition + 1
         IPB(15)
         ' Total earned is the sum of the billable categories' amounts only.
-        Dim dispTOTALSALES As String = FormatCurrency(dblTotalSales, 2, True, 0, 0)
+        Dim dispTOTALSALES As String = FormatCurrency(dblTotalSales, 2, TriState.True, TriState.False, TriState.False)
         objDisplay_ReportResults.DrawString("Total Billable Time, ", GeneralFont7, BlackBrush, 5, intReportPosition * 14)
         objDisplay_ReportResults.DrawString(dispTOTALTIME, GeneralFont7, BlackBrush, intReportPositionX - 30, intReportPosition * 14)
         strLine(10) = "Total Billable Time: " & dispTOTALTIME

@@ -314,7 +314,7 @@ Partial Public Class frmMain
         dtr.Close()
         cmd.Dispose()
         ' A running subtask is rejected before any period is looked up.
-        If flgOnOrOff = True Then MsgBox("Please turn a subtask off before attempting to edit it.", 64, "Edit mode.") : flgProcessingExistingOverviewClick = False : Exit Sub
+        If flgOnOrOff = True Then MsgBox("Please turn a subtask off before attempting to edit it.", MsgBoxStyle.Information, "Edit mode.") : flgProcessingExistingOverviewClick = False : Exit Sub
 
         ' Reset before the search so a failed lookup cannot reuse the record from an earlier edit.
         dblStartOfSelectedSubTask = 0
@@ -397,7 +397,7 @@ Partial Public Class frmMain
         End Try
         dtr.Close()
         cmd.Dispose()
-        If flgOnOrOff = True Then MsgBox("Please turn a subtask off before attempting to edit it.", 64, "Edit mode.") : flgProcessingExistingOverviewClick = False : Exit Sub
+        If flgOnOrOff = True Then MsgBox("Please turn a subtask off before attempting to edit it.", MsgBoxStyle.Information, "Edit mode.") : flgProcessingExistingOverviewClick = False : Exit Sub
 
         dblStartOfSelectedSubTask = 0
         dblEndOfSelectedSubTask = 0

@@ -63,7 +63,7 @@ Partial Public Class frmMain
         cmd.Dispose()
         datMonday = DefaultDate2        'Set datMonday as the first datexm value
         'this code ensures that the users first day ie monday is set correctly
-        Do While Weekday(Me.datMonday) <> 2
+        Do While Weekday(Me.datMonday) <> FirstDayOfWeek.Monday
             datMonday = DateAdd("d", -1, datMonday)
         Loop
         datNextMonday = DateAdd("d", 7, datMonday)
@@ -81,7 +81,7 @@ Partial Public Class frmMain
             If dPT > dMaxV2P Then dMaxV2P = dPT
             datMonday = DateAdd("d", 7, datMonday)
             'this code ensures that the users first day ie monday is set correctly
-            Do While Weekday(Me.datMonday) <> 2
+            Do While Weekday(Me.datMonday) <> FirstDayOfWeek.Monday
                 datMonday = DateAdd("d", -1, datMonday)
             Loop
             datNextMonday = DateAdd("d", 7, datMonday)
@@ -257,13 +257,13 @@ Partial Public Class frmMain
         ' opens the day view, 193 to 213 the week view and 217 to 237 the month view.
         If Xpos >= 169 And Xpos <= 189 And Ypos >= 215 And Ypos <= 231 Then
             PlaySound.MenuPop()
-            picOver1.Visible = 0 'False
-            picOver3.Visible = 0 'False
-            picOver2.Visible = 1 'True
+            picOver1.Visible = False
+            picOver3.Visible = False
+            picOver2.Visible = True
             fraOverview.Left = 0
             fraOverview.Top = 0
             HideAllFrames()
-            fraOverview.Visible = 1 'True
+            fraOverview.Visible = True
             fraOverview.BringToFront()
             InitPB()
             IPB(7)
@@ -280,13 +280,13 @@ Partial Public Class frmMain
         If Xpos >= 217 And Xpos <= 237 And Ypos >= 215 And Ypos <= 231 Then
             PlaySound.MenuPop()
 
-            picOver1.Visible = 0 ' False
-            picOver2.Visible = 0 'False
-            picOver3.Visible = 1 ' True
+            picOver1.Visible = False
+            picOver2.Visible = False
+            picOver3.Visible = True
             fraOverview.Left = 0
             fraOverview.Top = 0
             HideAllFrames()
-            fraOverview.Visible = 1 'True
+            fraOverview.Visible = True
             fraOverview.BringToFront()
             InitPB()
             IPB(7)
@@ -365,13 +365,13 @@ Partial Public Class frmMain
         End If
         If Xpos >= 193 And Xpos <= 213 And Ypos >= 215 And Ypos <= 231 Then
             PlaySound.MenuPop()
-            picOver2.Visible = 0 ' False
-            picOver3.Visible = 0 ' False
-            picOver1.Visible = 1 ' True
+            picOver2.Visible = False
+            picOver3.Visible = False
+            picOver1.Visible = True
             fraOverview.Left = 0
             fraOverview.Top = 0
             HideAllFrames()
-            fraOverview.Visible = 1 'True
+            fraOverview.Visible = True
             fraOverview.BringToFront()
             InitPB()
             IPB(7)
@@ -386,11 +386,11 @@ Partial Public Class frmMain
             PlaySound.MenuPop()
             fraOverview.Left = 0
             fraOverview.Top = 0
-            picOver1.Visible = 0 'False
-            picOver2.Visible = 0 'False
-            picOver3.Visible = 1 'True
+            picOver1.Visible = False
+            picOver2.Visible = False
+            picOver3.Visible = True
             HideAllFrames()
-            fraOverview.Visible = 1 'True
+            fraOverview.Visible = True
             fraOverview.BringToFront()
 
             InitPB()
@@ -464,11 +464,11 @@ Partial Public Class frmMain
             PlaySound.MenuPop()
             fraOverview.Left = 0
             fraOverview.Top = 0
-            picOver1.Visible = 0 'False
-            picOver3.Visible = 0 'False
-            picOver2.Visible = 1 'True
+            picOver1.Visible = False
+            picOver3.Visible = False
+            picOver2.Visible = True
             HideAllFrames()
-            fraOverview.Visible = 1 'True
+            fraOverview.Visible = True
             fraOverview.BringToFront()
             InitPB()
             IPB(7)
@@ -483,11 +483,11 @@ Partial Public Class frmMain
             PlaySound.MenuPop()
             fraOverview.Left = 0
             fraOverview.Top = 0
-            picOver2.Visible = 0 ' False
-            picOver3.Visible = 0 'False
-            picOver1.Visible = 1 'True
+            picOver2.Visible = False
+            picOver3.Visible = False
+            picOver1.Visible = True
             HideAllFrames()
-            fraOverview.Visible = 1 'True
+            fraOverview.Visible = True
             fraOverview.BringToFront()
             InitPB()
             IPB(7)
@@ -604,7 +604,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
         ' flgProcessingExistingOverviewClick stays set while the edit panel is showing.
-        fraEdit.Visible = 1 'True
+        fraEdit.Visible = True
         UpdateEditModeDisplay()
     End Sub
 End Class

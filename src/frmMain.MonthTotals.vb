@@ -153,136 +153,136 @@ TotalTheMonth:
             ' FormatCurrency is called with 2 decimals, a leading zero (-1), no parentheses for
             ' negatives (0) and no digit grouping (0). For example, 1234.5 gives a figure such as
             ' "$1234.50" in the current culture, and that figure has no thousands separators.
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                           GeneralFont7, _
                                           BlackBrush, _
                                          65, 147)
             'Assign to OverView object
-            strOverViewOutputLines(1, 1) = txt1.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(1, 1) = txt1.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             ' Column 2 matches column 1 except for a comma after the colon; this comma is the only
             ' one added unless the button label itself contains a comma.
-            strOverViewOutputLines(1, 2) = txt1.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(1, 2) = txt1.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
         Else
             'Clear the unused
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                           GeneralFont7, _
                                           BlackBrush, _
                                          65, 147)
             'Assign to overview
-            strOverViewOutputLines(1, 1) = txt1.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(1, 2) = txt1.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(1, 1) = txt1.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(1, 2) = txt1.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
 
         If intButtonBillable(2) = 1 Then
             GET_dblRESULT_RANGE(2)
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                  GeneralFont7, _
                                                  BlackBrush, _
                                                 65, 159)
             'Assign to overview
-            strOverViewOutputLines(2, 1) = txt2.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(2, 2) = txt2.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(2, 1) = txt2.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(2, 2) = txt2.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
 
             dblTotalCost = dblTotalCost + dblResult
         Else
             'Clear the unused
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                            GeneralFont7, _
                                            BlackBrush, _
                                           65, 159)
             'Assign to overview
-            strOverViewOutputLines(2, 1) = txt2.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(2, 2) = txt2.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(2, 1) = txt2.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(2, 2) = txt2.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
 
         If intButtonBillable(3) = 1 Then
             GET_dblRESULT_RANGE(3)
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                  GeneralFont7, _
                                                  BlackBrush, _
                                                 65, 171)
             'Assign to overview object
-            strOverViewOutputLines(3, 1) = txt3.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(3, 2) = txt3.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(3, 1) = txt3.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(3, 2) = txt3.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
 
             dblTotalCost = dblTotalCost + dblResult
         Else
             'Clear the unused
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                            GeneralFont7, _
                                            BlackBrush, _
                                           65, 171)
             ' Assign to overview object
-            strOverViewOutputLines(3, 1) = txt3.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(3, 2) = txt3.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(3, 1) = txt3.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(3, 2) = txt3.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
 
 
         If intButtonBillable(4) = 1 Then
             GET_dblRESULT_RANGE(4)
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                  GeneralFont7, _
                                                  BlackBrush, _
                                                 65, 183)
             'Assign to overview object
-            strOverViewOutputLines(4, 1) = txt4.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(4, 2) = txt4.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(4, 1) = txt4.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(4, 2) = txt4.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
 
             dblTotalCost = dblTotalCost + dblResult
         Else
             'Clear the unused
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                           GeneralFont7, _
                           BlackBrush, _
                          65, 183)
             'Assign to overview object
-            strOverViewOutputLines(4, 1) = txt4.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(4, 2) = txt4.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(4, 1) = txt4.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(4, 2) = txt4.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
 
         '*****************************************************************
 
         If intButtonBillable(5) = 1 Then
             GET_dblRESULT_RANGE(5)
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                  GeneralFont7, _
                                                  BlackBrush, _
                                                 178, 147)
             'Assign to Overview object
-            strOverViewOutputLines(5, 1) = txt5.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(5, 2) = txt5.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(5, 1) = txt5.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(5, 2) = txt5.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalCost = dblTotalCost + dblResult
         Else
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                                 GeneralFont7, _
                                                 BlackBrush, _
                                                178, 147)
             'Assign to Overview object
-            strOverViewOutputLines(5, 1) = txt5.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(5, 2) = txt5.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(5, 1) = txt5.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(5, 2) = txt5.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
 
         End If
 
 
         If intButtonBillable(6) = 1 Then
             GET_dblRESULT_RANGE(6)
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                     GeneralFont7, _
                                                     BlackBrush, _
                                                    178, 159)
             'Assign to Overview
-            strOverViewOutputLines(6, 1) = txt6.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(6, 2) = txt6.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(6, 1) = txt6.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(6, 2) = txt6.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalCost = dblTotalCost + dblResult
         Else
             'Clear the unused
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                                           GeneralFont7, _
                                                           BlackBrush, _
                                                           178, 159)
             'Assign to Overview
-            strOverViewOutputLines(6, 1) = txt6.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(6, 2) = txt6.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(6, 1) = txt6.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(6, 2) = txt6.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
 
         End If
 
@@ -290,52 +290,52 @@ TotalTheMonth:
         If intButtonBillable(7) = 1 Then
             GET_dblRESULT_RANGE(7)
 
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                     GeneralFont7, _
                                                     BlackBrush, _
                                                    178, 171)
             'Assign to Overview
-            strOverViewOutputLines(7, 1) = txt7.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(7, 2) = txt7.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(7, 1) = txt7.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(7, 2) = txt7.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
             dblTotalCost = dblTotalCost + dblResult
         Else
 
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                                    GeneralFont7, _
                                                    BlackBrush, _
                                                   178, 171)
             'Clear the unused
-            strOverViewOutputLines(7, 1) = txt7.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(7, 2) = txt7.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(7, 1) = txt7.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(7, 2) = txt7.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
         End If
 
 
         If intButtonBillable(8) = 1 Then
             GET_dblRESULT_RANGE(8)
 
-            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False), _
                                                     GeneralFont7, _
                                                     BlackBrush, _
                                                    178, 183)
             'Assign to overview
-            strOverViewOutputLines(8, 1) = txt8.Text & ": " & FormatCurrency(dblResult, 2, -1, 0, 0)
-            strOverViewOutputLines(8, 2) = txt8.Text & ": ," & FormatCurrency(dblResult, 2, -1, 0, 0)
+            strOverViewOutputLines(8, 1) = txt8.Text & ": " & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(8, 2) = txt8.Text & ": ," & FormatCurrency(dblResult, 2, TriState.True, TriState.False, TriState.False)
 
             dblTotalCost = dblTotalCost + dblResult
         Else
             'Clear the unused
-            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, -1, 0, 0), _
+            objDisplay_Over3Object.DrawString(FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False), _
                                                    GeneralFont7, _
                                                    BlackBrush, _
                                                    178, 183)
             'Assign to overview
-            strOverViewOutputLines(8, 1) = txt8.Text & ": " & FormatCurrency(0, 2, -1, 0, 0)
-            strOverViewOutputLines(8, 2) = txt8.Text & ": ," & FormatCurrency(0, 2, -1, 0, 0)
+            strOverViewOutputLines(8, 1) = txt8.Text & ": " & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
+            strOverViewOutputLines(8, 2) = txt8.Text & ": ," & FormatCurrency(0, 2, TriState.True, TriState.False, TriState.False)
 
         End If
 
         ' Only billable buttons add to dblTotalCost, so buttons shown as zero add nothing.
-        strTempFormatTotal = FormatCurrency(dblTotalCost, 2, -1, 0, 0)
+        strTempFormatTotal = FormatCurrency(dblTotalCost, 2, TriState.True, TriState.False, TriState.False)
 
         strOverViewOutputLines(9, 1) = "Total for month: " & strTempFormatTotal
         strOverViewOutputLines(9, 2) = "Total for month: ," & strTempFormatTotal

@@ -38,7 +38,7 @@ Partial Public Class frmMain
                 ' The arguments mean two decimal places, a leading zero, no parentheses for
                 ' negatives and no digit grouping. Under a decimal-point culture this shows
                 ' "8.00".
-                txtHoursInDay.Text = FormatNumber(8, 2, -1, 0, 0)
+                txtHoursInDay.Text = FormatNumber(8, 2, TriState.True, TriState.False, TriState.False)
             End If
             For Each txtRate As TextBox In New TextBox() {txtRate1, txtRate2, txtRate3, txtRate4, txtRate5, txtRate6, txtRate7, txtRate8}
                 If Not IsNumeric(txtRate.Text) Then

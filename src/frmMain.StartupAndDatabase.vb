@@ -37,7 +37,7 @@ Partial Public Class frmMain
 
             ' ********************* DETECT EURO OR ENGLISH AMOUNT FORMAT *********************
 
-            If Mid(FormatNumber("0", 2, -1, 0, 0), 2, 1) = "," Then
+            If Mid(FormatNumber("0", 2, TriState.True, TriState.False, TriState.False), 2, 1) = "," Then
                 ' FormatNumber of 0 with two decimals and a leading zero gives "0.00" or "0,00",
                 ' so the second character is the decimal separator.
                 flgEuropeanAmountFormat = True

@@ -257,8 +257,7 @@ Partial Public Class frmMain
 	End Sub
 	
 	Private Sub ResetTask()
-		' 36 is 32 (question icon) plus 4 (Yes/No buttons).
-		response = MsgBox("Are you sure that you want to reset the times and values for this task ?", 36, "Reset ?")
+		response = MsgBox("Are you sure that you want to reset the times and values for this task ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Reset ?")
 		
 		If response = MsgBoxResult.No Then Exit Sub
 		
